@@ -1,0 +1,187 @@
+Public Class Xemop
+    Dim ArqX As String
+    Dim RX As Integer
+    Private Sub Xemop_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+        If TextBox5.Text = "" Then TextBox5.Text = Today()
+        ArqX = Diretorio & "\Xemop.dcx"
+        ' Every activation goes back to record 1, so returning to this form always shows the first
+        ' item.
+        RX = 1
+        CarregaX()
+    End Sub
+
+    Private Sub Xemop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+    Sub CarregaX()
+        Dim Sx As String
+
+        ' Each record is 300 characters. Column 1 is the deletion flag "*", code 2-13, description
+        ' 14-213, unit 214-223, price 224-238 and date 239-246.
+        Sx = Space(300)
+        If Dir(ArqX) = "" Then
+
+        Else
+            If FileLen(ArqX) = 0 Then
+                Exit Sub
+            Else
+                ' File number 1 is shared by every routine here, so it is closed before being
+                ' reopened.
+                FileClose(1)
+                FileOpen(1, ArqX, OpenMode.Random, , , 300)
+                FileGet(1, Sx, RX)
+                If Mid(Sx, 1, 1) <> "*" Then
+                    TextBox1.Text = Mid(Sx, 2, 12)
+                    TextBox2.Text = Mid(Sx, 14, 200)
+                    TextBox3.Text = Mid(Sx, 214, 10)
+                    TextBox4.Text = Mid(Sx, 224, 15)
+                    TextBox5.Text = Mid(Sx, 239, 8)
+                End If
+                If Mid(Sx, 1, 1) = "*" Then
+                    TextBox1.Text = ""
+                    TextBox2.Text = "item excluido"
+                    TextBox3.Text = ""
+                    TextBox4.Text = ""
+                    TextBox5.Text = ""
+                End If
+
+                FileClose(1)
+            End If
+        End If
+    End Sub
+    Sub Grava()
+        Dim Ma As String
+        Dim m, Sd, Su, I, D As String
+        Dim L, ua As Integer
+        Dim Vu(1) As String
+        m = Trim(TextBox1.Text)
+        Sd = Trim(TextBox2.Text)
+        Su = Trim(TextBox3.Text)
+        I = Trim(TextBox4.Text)
+        D = Trim(TextBox5.Text)
+
+        If m = "" Or Sd = "" Or Su = "" Or I = "" Or D = "" Then
+            MsgBox("dados incompletos")
+            Exit Sub
+        End If
+
+        If PadraoEmop(m) = False Then
+            MsgBox("Código fora do padrão Emop.Use nn.nnn.nnn-n sendo ultimo digito maior que 4")
+            ItemNovo()
+        End If
+        ' Character 12 is the final digit of nn.nnn.nnn-n, and it must be 5 to 9.
+        If XVal(Mid(m, 12, 1)) < 5 Then
+            MsgBox("Último algarismo do código deve ser maior que 4")
+            ItemNovo()
+        End If
+
+        If Len(Sd) > 200 Then
+            Ma = "Descrição não pode exceder 200 carateres." & _
+            "Sua descrição tem " & Len(Sd) & " caracteres"
+            MsgBox(Ma)
+            ItemNovo()
+        End If
+
+        For L = 1 To Len(I)
+            If Mid(I, L, 1) = "," Then
+                MsgBox("preço: Use PONTO no lugar da VIRGULA")
+                ItemNovo()
+            End If
+        Next L
+        ' The date must be exactly dd/mm/aa, 8 characters with slashes at positions 3 and 6.
+        If Len(D) <> 8 Or Mid(D, 3, 1) <> "/" Or Mid(D, 6, 1) <> "/" Then
+            MsgBox("Data fora do padrão. Use dd/mm/aa")
+            ItemNovo()
+        End If
+
+        FileClose(1)
+        FileOpen(1, ArqX, OpenMode.Random, , , 300)
+
+        Ma = Space(300)
+        Ma = Space(300)
+        ' Values longer than their field are cut to the field width by Mid assignment.
+        Mid(Ma, 2, 12) = m
+        Mid(Ma, 14, 200) = Sd
+        Mid(Ma, 214, 10) = Su
+        Mid(Ma, 224, 15) = I
+        Mid(Ma, 239, 8) = D
+
+        FilePut(1, Ma, RX)
+        FileClose(1)
+
+
+    End Sub
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Call Grava()
+        MsgBox("Para incorporar o item ao catálogo é necessário re-iniciar o Obrelix")
+    End Sub
+    Function PadraoEmop(ByVal c) As Boolean
+        PadraoEmop = True
+        If Len(c) <> 12 Then PadraoEmop = False
+        If Mid(c, 3, 1) <> "." Then PadraoEmop = False
+        If Mid(c, 7, 1) <> "." Then PadraoEmop = False
+        If Mid(c, 11, 1) <> "-" Then PadraoEmop = False
+    End Function
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        FRMserv.Show()
+        Me.Visible = False
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        RX = RX - 1
+        If RX = 0 Then RX = 1
+        CarregaX()
+    End Sub
+
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+
+        RX = RX + 1
+
+        ' The last record number is the file length divided by 300, so a 900-byte file holds 3
+        ' records.
+        If RX > FileLen(ArqX) / 300 Then RX = FileLen(ArqX) / 300
+        CarregaX()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ' The next save writes to record RX+1.
+        RX = RX + 1
+        ItemNovo()
+
+    End Sub
+    Sub ItemNovo()
+        TextBox1.Text = ""
+        TextBox2.Text = ""
+        TextBox3.Text = ""
+        TextBox4.Text = ""
+        ' Takes "dd/mm/" and the last two year digits from a dd/mm/yyyy date to fit the
+        ' 8-character field.
+        TextBox5.Text = Mid(Today, 1, 6) & Mid(Today, 9, 2)
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+
+        Dim Sx As String
+
+        Sx = Space(300)
+        If Dir(ArqX) = "" Then
+
+        Else
+            If FileLen(ArqX) = 0 Then
+                Exit Sub
+            Else
+                FileClose(1)
+                FileOpen(1, ArqX, OpenMode.Random, , , 300)
+                FileGet(1, Sx, RX)
+                FileGet(1, Sx, RX)
+                ' Only the flag is set, so the record stays in place and later record numbers do
+                ' not shift.
+                Mid(Sx, 1, 1) = "*"
+                FilePut(1, Sx, RX)
+                FileClose(1)
+            End If
+        End If
+    End Sub
+
+End Class
