@@ -372,7 +372,7 @@ Partial Public Class FRMserv
         TrocaSistema("F")
     End Sub
 
-    Private Sub TextBox5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.Click
         ListBox1.Visible = False
         If Sistema = "E" Or Sistema = "e" Then Exit Sub
         TrocaSistema(Sistema)

@@ -310,7 +310,7 @@ Partial Public Class FRMserv
     End Sub
 
 
-    Private Sub ListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox3.SelectedIndexChanged
         ' escolha de mes para troca sistema
         Dim ms As String = ListBox3.Text
         ' The leading space is part of the list entry and must match exactly.
@@ -496,7 +496,7 @@ Partial Public Class FRMserv
 
     End Sub
 
-    Private Sub VScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub VScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
 
         ' The maximum is set for the current system before the value is read, because each
         ' system's catalogue has a different length.
@@ -539,11 +539,11 @@ Partial Public Class FRMserv
         DataGridView1.FirstDisplayedScrollingRowIndex = 0
     End Sub
 
-    Private Sub Button41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button41.Click
         CategoriaMenos()
     End Sub
 
-    Private Sub Button40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button40.Click
         CategoriaMais()
     End Sub
 

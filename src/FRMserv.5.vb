@@ -171,7 +171,7 @@ Partial Public Class FRMserv
 
     End Sub
 
-    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
         ' The first two characters of each item added below are the category prefix that
         ' ListBox4_SelectedIndexChanged reads back.
         ListBox4.Items.Clear()
@@ -257,7 +257,7 @@ Partial Public Class FRMserv
         End If
     End Sub
 
-    Private Sub ListBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox4.SelectedIndexChanged
         Dim a As String, i As Integer
         If Sistema = "F" Then
             ' Builds the lowest code in the category, e.g. "AL" gives "AL00000000". The negated
