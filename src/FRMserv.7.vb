@@ -24,7 +24,7 @@ Partial Public Class FRMserv
     Private Sub DataGridView3_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
     End Sub
 
-    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
         Dim kCol As Integer, cod As String, cod1 As String, kres As Integer, codRe As String, kEle As Integer
         Dim tipoele As String, i As Integer, numero As String, codAtu As String, icomp As Integer, Tipo As String
         Dim tComp As Boolean, t13a As Boolean
@@ -118,7 +118,7 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub Button52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button52.Click
-        Dim cod As String, kk As Integer
+        Dim kk As Integer
         ' Nothing runs unless the first selection slot is filled.
         Kultima = 0 : If Trim(MatrizSel(1)) = "" Then MsgBox("Nenhum item selecionado") : Exit Sub
         ' A single Excel instance and workbook receives every selected composition. xlw holds its
@@ -127,22 +127,7 @@ Partial Public Class FRMserv
         xl.Workbooks.Add()
         xlw = xl.ActiveWorkbook.Sheets.Item(1)
         For kk = 1 To UBound(MatrizSel)
-            cod = Trim(Microsoft.VisualBasic.Mid(MatrizSel(kk), 1, 15))
-            If EhCodEmop(cod) Then Call EncheMatrizCompoEmop(cod)
-            If EhCodSCO(cod) = True Then Call EncheMatrizCompoSCO(cod)
-            ' The catalog is chosen by code shape. A 12-character code selects "E". A 13-character
-            ' code with "-" at position 12 selects "e", and any other 13-character code selects
-            ' "F".
-            If Len(cod) = 12 Then Call TrocaSistema("E") : RE = AchaRe(cod) : Call EncheQuadroEmop(RE)
-            If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call TrocaSistema("e") : RE = AchaRe(cod) : Call EncheQuadroEmop13(RE)
-            If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call TrocaSistema("F") : RF = AchaRF(cod) : Call EncheQuadroSCO(RF)
-            ' Only codes of 12 to 14 characters are passed to the spreadsheet.
-            If Len(cod) > 11 And Len(cod) < 15 Then
-                If Len(cod) = 12 Then Call EncheGridCompo(AchaPrixServ(cod))
-                If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call EncheGridCompo13a(AchaPrixServ(cod))
-                If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call EncheGridCompo(AchaPrixServ(cod))
-                Call PassaCompoParaExcel()
-            End If
+            Call CompoParaExcel(Trim(Microsoft.VisualBasic.Mid(MatrizSel(kk), 1, 15)))
         Next kk
         ' Excel is shown only after all items are written. Dropping the references afterwards
         ' leaves the workbook open for the user.
@@ -151,6 +136,27 @@ Partial Public Class FRMserv
 
         Me.Cursor = Cursors.Default
 
+    End Sub
+
+    ''' <summary>
+    ''' Shows the composition of cod in DataGridView3 and passes it to the sheet below row Kultima.
+    ''' </summary>
+    Private Sub CompoParaExcel(ByVal cod As String)
+        If EhCodEmop(cod) Then Call EncheMatrizCompoEmop(cod)
+        If EhCodSCO(cod) = True Then Call EncheMatrizCompoSCO(cod)
+        ' The catalog is chosen by code shape. A 12-character code selects "E". A 13-character
+        ' code with "-" at position 12 selects "e", and any other 13-character code selects
+        ' "F".
+        If Len(cod) = 12 Then Call TrocaSistema("E") : RE = AchaRe(cod) : Call EncheQuadroEmop(RE)
+        If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call TrocaSistema("e") : RE = AchaRe(cod) : Call EncheQuadroEmop13(RE)
+        If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call TrocaSistema("F") : RF = AchaRF(cod) : Call EncheQuadroSCO(RF)
+        ' Only codes of 12 to 14 characters are passed to the spreadsheet.
+        If Len(cod) > 11 And Len(cod) < 15 Then
+            If Len(cod) = 12 Then Call EncheGridCompo(AchaPrixServ(cod))
+            If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call EncheGridCompo13a(AchaPrixServ(cod))
+            If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call EncheGridCompo(AchaPrixServ(ReduzCodSCO(cod)))
+            Call PassaCompoParaExcel()
+        End If
     End Sub
 
     Private Sub GroupBox16_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox16.Enter

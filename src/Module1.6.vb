@@ -428,4 +428,66 @@ PROX:
 
     End Sub
 
+    ''' <summary>
+    ''' One sheet with the system and month base in the title row, then code, description, unit
+    ''' and price of every service of the current system.
+    ''' </summary>
+    Sub CatalogoNoExcel()
+        Dim xlApp As Excel.Application
+        Dim k, n As Integer
+        Dim cod, des, unid, prix, t As String
+        xlApp = CreateObject("Excel.Application")
+        xlApp.Workbooks.Add()
+        xlApp.Range("A1").Value = FRMserv.TextBox5.Text
+        xlApp.Range("B1").Value = FRMserv.TextBox2.Text
+        If Sistema = "E" Then n = UBound(EmopSER)
+        If Sistema = "e" Then AbreArquivosEmop13a() : n = LOF(1) / 350
+        If Sistema = "F" Then n = UBound(RioSer)
+        If Sistema = "S" Then n = UBound(SnpServ)
+        For k = 1 To n
+            If Sistema = "E" Then cod = Mid(EmopSER(k), 2, 6) & "." & Mid(EmopSER(k), 8, 5)
+            If Sistema = "e" Then
+                t = Space(350)
+                FileGet(1, t, k, True)
+                cod = Trim(Mid(t, 2, 13))
+            End If
+            If Sistema = "F" Then cod = ConfiguraCodSCO(Mid(RioSer(k), 2, 10))
+            If Sistema = "S" Then cod = Trim(Mid(SnpServ(k), 2, 15))
+            des = "" : unid = "" : prix = ""
+            AchaServico(cod, des, unid, prix)
+            xlApp.Range("A" & k + 1).Value = cod
+            xlApp.Range("B" & k + 1).Value = des
+            xlApp.Range("C" & k + 1).Value = unid
+            xlApp.Range("D" & k + 1).Value = prix
+        Next
+        xlApp.Visible = True
+        xlApp = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' One sheet with a row per selected code, up to the first blank slot: code, month base kept
+    ''' with it, description, unit and price.
+    ''' </summary>
+    Sub ArquivoSelNoExcel()
+        Dim xlApp As Excel.Application
+        Dim i As Integer
+        Dim cod, des, unid, prix As String
+        If Trim(MatrizSel(1)) = "" Then MsgBox("Nenhum item selecionado") : Exit Sub
+        xlApp = CreateObject("Excel.Application")
+        xlApp.Workbooks.Add()
+        For i = 1 To UBound(MatrizSel)
+            If Trim(MatrizSel(i)) = "" Then Exit For
+            cod = Trim(Mid(MatrizSel(i), 1, 15))
+            des = "" : unid = "" : prix = ""
+            AchaServico(cod, des, unid, prix)
+            xlApp.Range("A" & i).Value = cod
+            xlApp.Range("B" & i).Value = Trim(Mid(MatrizSel(i), 16, 5))
+            xlApp.Range("C" & i).Value = des
+            xlApp.Range("D" & i).Value = unid
+            xlApp.Range("E" & i).Value = prix
+        Next
+        xlApp.Visible = True
+        xlApp = Nothing
+    End Sub
+
 End Module

@@ -288,4 +288,65 @@ Partial Module Module1
         Next
         FileClose(1)
     End Sub
+    ''' <summary>
+    ''' Finds a service code in its own system, told by its shape as elsewhere, and gives its
+    ''' description, unit and price at the system's current month base. False when not found.
+    ''' </summary>
+    Public Function AchaServico(ByVal codigo As String, ByRef descricao As String, ByRef unidade As String, ByRef preco As String) As Boolean
+        Dim k As Integer, t As String
+        codigo = Trim(codigo)
+        If EhCodEmop(codigo) And Len(codigo) = 12 Then
+            k = AchaRe(codigo)
+            If k <= 0 Then Return False
+            descricao = Trim(Mid(EmopSER(k), 13, 200))
+            unidade = Trim(Mid(EmopSER(k), 213, 10))
+            preco = AchaPrixServ(codigo)
+        ElseIf EhCodEmop(codigo) And Len(codigo) = 13 Then
+            k = AchaRe(codigo)
+            If k <= 0 Then Return False
+            t = Space(350)
+            FileGet(1, t, k, True)
+            descricao = Trim(Mid(t, 15, 250))
+            unidade = Trim(Mid(t, 265, 10))
+            preco = Trim(Mid(t, 276, 15))
+        ElseIf EhCodSCO(codigo) Then
+            k = AchaRF(codigo)
+            If k <= 0 Then Return False
+            descricao = Trim(Mid(RioSer(k), 12, 1800))
+            unidade = Trim(Mid(RioSer(k), 1812, 10))
+            preco = AchaPrixServ(Mid(RioSer(k), 2, 10))
+        ElseIf EhCodSINAPI(codigo) Then
+            k = AchaRS(codigo)
+            If k <= 0 Then Return False
+            descricao = Trim(Mid(SnpServ(k), 17, 300))
+            unidade = Trim(Mid(SnpServ(k), 317, 10))
+            preco = Trim(Mid(SnpServ(k), 327, 15))
+        Else
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Adds a budget line for codigo after the last filled line of MatrizPlan: code 17-31,
+    ''' description 32-931, unit 932-941 and unit price 942-956; item number and quantity stay
+    ''' blank for the user.
+    ''' </summary>
+    Public Sub IncluiItemNaPlan(ByVal codigo As String)
+        Dim descricao, unidade, preco As String, n As Integer
+        If Not AchaServico(codigo, descricao, unidade, preco) Then
+            MsgBox("Código " & codigo & " não encontrado", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+        For n = UBound(MatrizPlan) To 2 Step -1
+            If Trim(MatrizPlan(n)) <> "" Then Exit For
+        Next
+        n = n + 1
+        If n > UBound(MatrizPlan) Then ReDim Preserve MatrizPlan(n)
+        MatrizPlan(n) = Space(990)
+        Mid(MatrizPlan(n), 17, 15) = Trim(codigo)
+        Mid(MatrizPlan(n), 32, 900) = descricao
+        Mid(MatrizPlan(n), 932, 10) = unidade
+        Mid(MatrizPlan(n), 942, 15) = preco
+    End Sub
 End Module
