@@ -73,7 +73,7 @@ Partial Public Class FRMserv
 
             MesbaseE = "1110"
             MesbaseF = "1110"
-            MesbaseF = "0611"
+            MesbaseS = "0611"
             Sistema = "E"
 
             CorrigeMesBaseErrado()
@@ -526,13 +526,13 @@ Partial Public Class FRMserv
         RSel = i
 
         If RSel > UBound(MatrizSel) Then ReDim Preserve MatrizSel(RSel)
-        ' Each entry is 20 characters: the code in columns 1-15 and "MM/YY" in columns 16-20.
+        ' Each entry is 20 characters: the code in columns 1-15 and the month base "MMYY" in
+        ' columns 16-20, the form Button7_Click restores into MesbaseE, MesbaseF or MesbaseS.
         MatrizSel(RSel) = Space(20)
         Mid(MatrizSel(RSel), 1, 15) = TextBox1.Text
         tmp = Trim(TextBox2.Text)
-        ' The two characters starting seven from the end and the last two characters are joined
-        ' with "/".
-        tmp = Mid(tmp, Len(tmp) - 6, 2) & "/" & Mid(tmp, Len(tmp) - 1, 2)
+        ' The two characters starting seven from the end and the last two characters are joined.
+        tmp = Mid(tmp, Len(tmp) - 6, 2) & Mid(tmp, Len(tmp) - 1, 2)
         Mid(MatrizSel(RSel), 16, 5) = tmp
 
         Button7.Visible = True
@@ -545,7 +545,7 @@ Partial Public Class FRMserv
 
     End Sub
 
-    Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
+    Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click, Button62.Click
         Dim i As Integer
 
         ' Slots fill from 1 upward, so a blank first slot means nothing is selected.

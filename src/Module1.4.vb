@@ -8,7 +8,7 @@ Partial Module Module1
         ' clamped to 1 through that count before FileGet reads record K.
         If K > LOF(1) / 350 Then K = LOF(1) / 350
         VettInter = Space(350)
-        FileGet(1, VettInter, K)
+        FileGet(1, VettInter, K, True)
         FRMserv.TextBox1.ForeColor = Color.Black
         FRMserv.VScrollBar2.Maximum = LOF(1) / 350
         FRMserv.VScrollBar2.Value = K

@@ -52,7 +52,7 @@ Partial Module Module1
                 If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
                 ' The record is 310 characters: description in 25-274, price in 275-289, unit in
                 ' 290-299.
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem) : axèx = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
                 If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
                 ' Only descriptions longer than 2 characters are written, as capital then
                 ' lowercase; shorter ones leave column 2 empty.
@@ -87,7 +87,7 @@ Partial Module Module1
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
                 If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem) : axèx = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
                 If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
                 If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
                 If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
@@ -117,7 +117,7 @@ Partial Module Module1
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
                 If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem) : axèx = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
                 If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
                 If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
                 If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
@@ -147,7 +147,7 @@ Partial Module Module1
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
                 If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem) : axèx = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
                 If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
                 If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
                 If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))

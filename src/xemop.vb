@@ -29,7 +29,7 @@ Public Class Xemop
                 ' reopened.
                 FileClose(1)
                 FileOpen(1, ArqX, OpenMode.Random, , , 300)
-                FileGet(1, Sx, RX)
+                FileGet(1, Sx, RX, True)
                 If Mid(Sx, 1, 1) <> "*" Then
                     TextBox1.Text = Mid(Sx, 2, 12)
                     TextBox2.Text = Mid(Sx, 14, 200)
@@ -106,7 +106,7 @@ Public Class Xemop
         Mid(Ma, 224, 15) = I
         Mid(Ma, 239, 8) = D
 
-        FilePut(1, Ma, RX)
+        FilePut(1, Ma, RX, True)
         FileClose(1)
 
 
@@ -173,12 +173,12 @@ Public Class Xemop
             Else
                 FileClose(1)
                 FileOpen(1, ArqX, OpenMode.Random, , , 300)
-                FileGet(1, Sx, RX)
-                FileGet(1, Sx, RX)
+                FileGet(1, Sx, RX, True)
+                FileGet(1, Sx, RX, True)
                 ' Only the flag is set, so the record stays in place and later record numbers do
                 ' not shift.
                 Mid(Sx, 1, 1) = "*"
-                FilePut(1, Sx, RX)
+                FilePut(1, Sx, RX, True)
                 FileClose(1)
             End If
         End If
