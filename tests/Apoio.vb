@@ -1,0 +1,54 @@
+' Test helpers: each test works on its own temporary copy of dados/ and a fresh FRMserv shown on it.
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module Apoio
+
+    ' Copies dados/ into a new temporary folder and makes it the current folder.
+    Function CopiaDados() As String
+        Dim raiz As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(raiz, "dados"))
+            raiz = Path.GetDirectoryName(raiz.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim pasta As String = Path.Combine(Path.GetTempPath(), "tormeno-" & Path.GetRandomFileName())
+        Directory.CreateDirectory(pasta)
+        For Each arquivo In Directory.GetFiles(Path.Combine(raiz, "dados"))
+            File.Copy(arquivo, Path.Combine(pasta, Path.GetFileName(arquivo)))
+        Next
+        ChDir(pasta)
+        Return pasta
+    End Function
+
+    ' A fresh FRMserv, loaded (Form1_Load) on a fresh copy of dados/ with no session file.
+    Function Abre() As FRMserv
+        CopiaDados()
+        Tormeno.My.MyProject.Forms.FRMserv = Nothing
+        Tormeno.My.MyProject.Forms.FRMwords = Nothing
+        Sistema = ""
+        ReDim MatrizSel(5)
+        ReDim MatrizPlan(5)
+        Dim f As FRMserv = Tormeno.My.MyProject.Forms.FRMserv
+        f.Show()
+        Return f
+    End Function
+
+    ' Runs a private event handler of a form as its control's event would.
+    Sub Clica(ByVal form As Object, ByVal metodo As String, Optional ByVal e As EventArgs = Nothing)
+        form.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public) _
+            .Invoke(form, New Object() {form, If(e, EventArgs.Empty)})
+    End Sub
+
+    ' The first row of a grid whose cell col holds texto, or -1.
+    Function Linha(ByVal grade As DataGridView, ByVal col As Integer, ByVal texto As String) As Integer
+        For Each r As DataGridViewRow In grade.Rows
+            If Trim(CStr(r.Cells(col).Value)) = texto Then Return r.Index
+        Next
+        Return -1
+    End Function
+
+    ' The text of the PastaN.txt that the Excel stand-in wrote in the current folder.
+    Function Pasta(ByVal n As Integer) As String
+        Return File.ReadAllText("Pasta" & n & ".txt")
+    End Function
+End Module

@@ -1,0 +1,183 @@
+' The catalogue jobs of FRMserv and FRMwords on the sample data.
+Public Class CatalogoTests
+
+    <Fact>
+    Sub Inicio_MostraOPrimeiroServicoEmop12a()
+        Dim f = Abre()
+        Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
+        Assert.Equal("12.001.005-0", f.TextBox1.Text)
+        Assert.Equal("M3", f.TextBox3.Text)
+        Assert.StartsWith("Argamassa de cimento e areia", f.TextBox4.Text)
+        Assert.Equal("R$ 300.23", f.TextBox6.Text)
+        Assert.Equal("preços 11/2010", f.TextBox2.Text)
+    End Sub
+
+    <Fact>
+    Sub Navegacao_BarraPercorreCadaSistema()
+        Dim f = Abre()
+        f.VScrollBar2.Value = 2
+        Assert.Equal("12.001.010-0", f.TextBox1.Text)
+        Assert.Equal("R$ 27.13", f.TextBox6.Text)
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        Assert.Equal("AL 05.05.0100", f.TextBox1.Text)
+        Assert.Equal("R$ 26.40", f.TextBox6.Text)
+        Clica(f, "Button11_Click")
+        f.VScrollBar2.Value = 2
+        Assert.Equal("00072131", f.TextBox1.Text)
+        ' Each system keeps its own place.
+        Clica(f, "Button10_Click")
+        Assert.Equal("12.001.010-0", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Sub TrocaSistema_MostraOCatalogoEscolhido()
+        Dim f = Abre()
+        Clica(f, "Button25_Click")
+        Assert.Equal("sistema SCO", f.TextBox5.Text)
+        Assert.Equal("SCO serviços", f.TabPage1.Text)
+        Assert.Equal("AL 05.05.0050", f.TextBox1.Text)
+        Clica(f, "Button11_Click")
+        Assert.Equal("SINAPI - RJ", f.TextBox5.Text)
+        Assert.Equal("00072130", f.TextBox1.Text)
+        Assert.Equal("R$ 38.90", f.TextBox6.Text)
+        Clica(f, "Button10_Click")
+        Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
+    End Sub
+
+    ' Picks a month in the list that Button28 ("mês base") fills.
+    Private Sub EscolheMes(ByVal f As FRMserv, ByVal mes As String)
+        Clica(f, "Button28_Click")
+        Assert.Contains(mes, f.ListBox1.Items.Cast(Of Object).Select(Function(i) CStr(i)))
+        f.ListBox1.SelectedItem = mes
+    End Sub
+
+    <Fact>
+    Sub MesBase_TrocaOsPrecosEmCadaSistema()
+        Dim f = Abre()
+        f.VScrollBar2.Value = 2
+        EscolheMes(f, "2011/11")
+        Assert.Equal("R$ 28.14", f.TextBox6.Text)
+        Assert.Equal("preços 11/2011", f.TextBox2.Text)
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        EscolheMes(f, "2011/11")
+        Assert.Equal("AL 05.05.0100", f.TextBox1.Text)
+        Assert.Equal("R$ 27.80", f.TextBox6.Text)
+        Clica(f, "Button11_Click")
+        EscolheMes(f, "2011/07")
+        Assert.Equal("R$ 40.26", f.TextBox6.Text)
+        ' A month from 1208 on is EMOP 13a.
+        Clica(f, "Button10_Click")
+        EscolheMes(f, "2013/03")
+        Assert.Equal("sistema EMOP 13a", f.TextBox5.Text)
+        Assert.Equal("12.001.0010-0", f.TextBox1.Text)
+        Assert.Equal("R$ 32.92", f.TextBox6.Text)
+        f.VScrollBar2.Value = 1
+        Assert.Equal("12.001.0005-0", f.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Sub ListaDeServicosEInsumos()
+        Dim f = Abre()
+        f.TabControl1.SelectedIndex = 1
+        f.VScrollBar1.Value = 3
+        Assert.Equal("12.001.020-0", f.TextBox1.Text)
+        Assert.NotEqual(-1, Linha(f.DataGridView1, 0, "12.005.010-0"))
+        f.TabControl1.SelectedIndex = 2
+        Dim r = Linha(f.DataGridView2, 0, "00113")
+        Assert.Equal("BETONEIRA 320 LITROS", f.DataGridView2.Rows(r).Cells(2).Value)
+        ' A re-used element shows the service it stands for, at that service's price.
+        r = Linha(f.DataGridView2, 0, "04010")
+        Assert.Equal("12.001.005-0", f.DataGridView2.Rows(r).Cells(1).Value)
+        Assert.Equal("300.2300", f.DataGridView2.Rows(r).Cells(4).Value)
+    End Sub
+
+    ' The composed price that the composition grid shows.
+    Private Function Composto(ByVal f As FRMserv) As String
+        Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
+    End Function
+
+    <Fact>
+    Sub Composicao_Emop12aEmop13aESco()
+        Dim f = Abre()
+        f.VScrollBar2.Value = 2
+        f.TabControl1.SelectedIndex = 3
+        Assert.Equal("12.001.010-0", f.TextBox14.Text)
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00113") + Linha(f.DataGridView3, 0, "00610"))
+        Assert.True(Linha(f.DataGridView3, 0, "04010") > Linha(f.DataGridView3, 1, "4 - RE-UTILIZADAS"))
+        Assert.Equal("27.13", Composto(f))
+        f.TabControl1.SelectedIndex = 0
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        f.TabControl1.SelectedIndex = 3
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "RSE004010"))
+        Assert.Equal("26.40", Composto(f))
+        f.TabControl1.SelectedIndex = 0
+        Clica(f, "Button10_Click")
+        EscolheMes(f, "2013/03")
+        f.TabControl1.SelectedIndex = 3
+        Assert.Equal("12.001.0010-0", f.TextBox14.Text)
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "04010"))
+        Assert.Equal("32.92", Composto(f))
+    End Sub
+
+    ' Clicks the code cell of a re-used element in the composition grid.
+    Private Sub Reduz(ByVal f As FRMserv, ByVal codigo As String)
+        Dim r = Linha(f.DataGridView3, 0, codigo)
+        f.DataGridView3.CurrentCell = f.DataGridView3.Rows(r).Cells(0)
+        Clica(f, "DataGridView3_CellContentClick", New DataGridViewCellEventArgs(0, r))
+    End Sub
+
+    <Fact>
+    Sub ReduzReutilizada_TrazSeusInsumosParaAComposicao()
+        Dim f = Abre()
+        f.VScrollBar2.Value = 2
+        f.TabControl1.SelectedIndex = 3
+        Assert.Equal(-1, Linha(f.DataGridView3, 0, "00210"))
+        Reduz(f, "04010")
+        Assert.Equal(-1, Linha(f.DataGridView3, 0, "04010"))
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00210"))
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00610"))
+        f.TabControl1.SelectedIndex = 0
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        f.TabControl1.SelectedIndex = 3
+        Reduz(f, "RSE004010")
+        Assert.Equal(-1, Linha(f.DataGridView3, 0, "RSE004010"))
+        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "MAT000210"))
+    End Sub
+
+    <Fact>
+    Sub BuscaPorPalavras_AchaUmAUmOsServicosComAsDuas()
+        Dim f = Abre()
+        Dim w As FRMwords = Tormeno.My.MyProject.Forms.FRMwords
+        w.TextBox1.Text = "pintura"
+        w.TextBox2.Text = "látex"
+        Clica(w, "Button1_Click")
+        Assert.StartsWith("17.017.010-0", w.TextBox3.Text)
+        Assert.Equal("17.017.010-0", f.TextBox1.Text)
+        Clica(w, "Button1_Click")
+        Assert.Equal("17.017.020-0", f.TextBox1.Text)
+        Clica(w, "Button1_Click")
+        Assert.StartsWith("Não foi encontrada", w.TextBox3.Text)
+        Assert.False(w.Button2.Enabled)
+    End Sub
+
+    <Fact>
+    Sub Selecao_AnteriorEProximoVoltamAosItens()
+        Dim f = Abre()
+        Clica(f, "Button24_Click")
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        Clica(f, "Button24_Click")
+        Assert.Equal("2 itens selecionados", f.Label1.Text)
+        Assert.Equal("AL 05.05.0100  1110 ", MatrizSel(2))
+        Clica(f, "Button7_Click")
+        Assert.Equal("12.001.005-0", f.TextBox1.Text)
+        Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
+        Assert.Equal("R$ 300.23", f.TextBox6.Text)
+        Clica(f, "Button8_Click")
+        Assert.Equal("AL 05.05.0100", f.TextBox1.Text)
+    End Sub
+End Class
