@@ -142,14 +142,14 @@ Partial Public Class FRMserv
     ''' Shows the composition of cod in DataGridView3 and passes it to the sheet below row Kultima.
     ''' </summary>
     Private Sub CompoParaExcel(ByVal cod As String)
-        If EhCodEmop(cod) Then Call EncheMatrizCompoEmop(cod)
-        If EhCodSCO(cod) = True Then Call EncheMatrizCompoSCO(cod)
         ' The catalog is chosen by code shape. A 12-character code selects "E". A 13-character
         ' code with "-" at position 12 selects "e", and any other 13-character code selects
-        ' "F".
+        ' "F". The system is switched first: TipoElemEmop reads it to tell re-used elements.
         If Len(cod) = 12 Then Call TrocaSistema("E") : RE = AchaRe(cod) : Call EncheQuadroEmop(RE)
         If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call TrocaSistema("e") : RE = AchaRe(cod) : Call EncheQuadroEmop13(RE)
         If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call TrocaSistema("F") : RF = AchaRF(cod) : Call EncheQuadroSCO(RF)
+        If EhCodEmop(cod) Then Call EncheMatrizCompoEmop(cod)
+        If EhCodSCO(cod) = True Then Call EncheMatrizCompoSCO(cod)
         ' Only codes of 12 to 14 characters are passed to the spreadsheet.
         If Len(cod) > 11 And Len(cod) < 15 Then
             If Len(cod) = 12 Then Call EncheGridCompo(AchaPrixServ(cod))

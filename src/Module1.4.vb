@@ -110,6 +110,9 @@ Partial Module Module1
         FRMserv.TextBox2.Text = "preços " & Mid(MesbaseF, 1, 2) & "/20" & Mid(MesbaseF, 3, 2)
         FRMserv.TextBox11.Text = "preços " & Mid(MesbaseF, 1, 2) & "/20" & Mid(MesbaseF, 3, 2)
         FRMserv.TextBox12.Text = "preços " & Mid(MesbaseF, 1, 2) & "/20" & Mid(MesbaseF, 3, 2)
+        FRMserv.TextBox14.Text = FRMserv.TextBox1.Text
+        FRMserv.TextBox15.Text = FRMserv.TextBox3.Text
+        FRMserv.TextBox16.Text = FRMserv.TextBox4.Text
         FRMserv.TextBox5.Text = "sistema SCO"
         FRMserv.TextBox10.Text = "sistema SCO"
         FRMserv.TextBox8.Text = "sistema SCO"
