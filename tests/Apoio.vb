@@ -33,6 +33,13 @@ Friend Module Apoio
         Return f
     End Function
 
+    ' Picks a month in the list that Button28 ("mês base") fills.
+    Sub EscolheMes(ByVal f As FRMserv, ByVal mes As String)
+        Clica(f, "Button28_Click")
+        Assert.Contains(mes, f.ListBox1.Items.Cast(Of Object).Select(Function(i) CStr(i)))
+        f.ListBox1.SelectedItem = mes
+    End Sub
+
     ' Runs a private event handler of a form as its control's event would.
     Sub Clica(ByVal form As Object, ByVal metodo As String, Optional ByVal e As EventArgs = Nothing)
         form.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public) _
@@ -47,8 +54,9 @@ Friend Module Apoio
         Return -1
     End Function
 
-    ' The text of the PastaN.txt that the Excel stand-in wrote in the current folder.
-    Function Pasta(ByVal n As Integer) As String
-        Return File.ReadAllText("Pasta" & n & ".txt")
+    ' The rows of the PastaN.txt that the Excel stand-in wrote in the current folder, without the
+    ' empty cells that pad each row to the sheet's width.
+    Function Pasta(ByVal n As Integer) As String()
+        Return File.ReadAllText("Pasta" & n & ".txt").TrimEnd(vbLf).Split(vbLf).Select(Function(l) l.TrimEnd(vbTab)).ToArray()
     End Function
 End Module

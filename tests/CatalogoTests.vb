@@ -45,13 +45,6 @@ Public Class CatalogoTests
         Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
     End Sub
 
-    ' Picks a month in the list that Button28 ("mês base") fills.
-    Private Sub EscolheMes(ByVal f As FRMserv, ByVal mes As String)
-        Clica(f, "Button28_Click")
-        Assert.Contains(mes, f.ListBox1.Items.Cast(Of Object).Select(Function(i) CStr(i)))
-        f.ListBox1.SelectedItem = mes
-    End Sub
-
     <Fact>
     Sub MesBase_TrocaOsPrecosEmCadaSistema()
         Dim f = Abre()

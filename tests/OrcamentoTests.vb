@@ -1,0 +1,212 @@
+' The budget page and the Excel exports (read back from the PastaN.txt of the Excel stand-in).
+Public Class OrcamentoTests
+
+    ' Selects the service now shown.
+    Private Sub Seleciona(ByVal f As FRMserv)
+        Clica(f, "Button24_Click")
+    End Sub
+
+    ' Selects 12.001.010-0 (EMOP 12a) and AL 05.05.0100 (SCO).
+    Private Function AbreComSelecao() As FRMserv
+        Dim f = Abre()
+        f.VScrollBar2.Value = 2
+        Seleciona(f)
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        Seleciona(f)
+        Return f
+    End Function
+
+    <Fact>
+    Sub IncluiItemESelecao_AcrescentamLinhasAoOrcamento()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui item AL 05.05.0100"
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
+        Dim g = f.DataGridView4
+        Assert.Equal("AL 05.05.0100", g.Rows(0).Cells(1).Value)
+        Assert.Equal("26.40", g.Rows(0).Cells(4).Value)
+        Assert.Equal("12.001.010-0", g.Rows(1).Cells(1).Value)
+        Assert.StartsWith("ALVENARIA DE TIJOLO", g.Rows(1).Cells(2).Value)
+        Assert.Equal("M2", g.Rows(1).Cells(3).Value)
+        Assert.Equal("27.13", g.Rows(1).Cells(4).Value)
+        Assert.Equal("AL 05.05.0100", g.Rows(2).Cells(1).Value)
+        Assert.Equal("", Trim(g.Rows(1).Cells(0).Value) & g.Rows(1).Cells(5).Value)
+    End Sub
+
+    <Fact>
+    Sub AchaServico_CadaSistemaPeloFormatoDoCodigo()
+        Dim f = Abre()
+        Dim d, u, p As String
+        d = "" : u = "" : p = ""
+        Assert.True(AchaServico("12.001.010-0", d, u, p))
+        Assert.Equal("27.13", p)
+        EscolheMes(f, "2013/03")
+        Assert.True(AchaServico("12.001.0010-0", d, u, p))
+        Assert.Equal("32.92", p)
+        Assert.True(AchaServico("AL 10.05.0050", d, u, p))
+        Assert.StartsWith("DIVISORIA DE GESSO", d)
+        Assert.True(AchaServico("00072130", d, u, p))
+        Assert.Equal("38.90", p)
+        Assert.False(AchaServico("12.001.015-0", d, u, p))
+        Assert.False(AchaServico("AL 05.05.0075", d, u, p))
+        Assert.False(AchaServico("00072135", d, u, p))
+        Assert.False(AchaServico("tijolo", d, u, p))
+    End Sub
+
+    <Fact>
+    Sub CatalogoNoExcel_UmaLinhaPorServico()
+        Dim f = Abre()
+        Clica(f, "Button6_Click")
+        Dim linhas = Pasta(1)
+        Assert.Equal("sistema EMOP 12a" & vbTab & "preços 11/2010", linhas(0))
+        Assert.Equal(8, linhas.Length)
+        Assert.StartsWith("12.001.005-0" & vbTab & "ARGAMASSA", linhas(1))
+        Assert.EndsWith(vbTab & "M3" & vbTab & "300.23", linhas(1))
+        Clica(f, "Button25_Click")
+        Clica(f, "Button6_Click")
+        Assert.Contains(Pasta(2), Function(l) l.StartsWith("AL 10.05.0050" & vbTab & "DIVISORIA DE GESSO"))
+    End Sub
+
+    <Fact>
+    Sub SelecaoNoExcel_CodigoMesDescricaoUnidadePreco()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button9_Click_1")
+        Dim linhas = Pasta(1)
+        Assert.Equal(2, linhas.Length)
+        Assert.StartsWith("12.001.010-0" & vbTab & "1110" & vbTab & "ALVENARIA", linhas(0))
+        Assert.EndsWith(vbTab & "27.13", linhas(0))
+        Assert.EndsWith(vbTab & "26.40", linhas(1))
+    End Sub
+
+    <Fact>
+    Sub ComposicoesDaSelecaoNoExcel_UmaSobAOutra()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button52_Click")
+        Dim linhas = Pasta(1)
+        Assert.StartsWith("12.001.010-0" & vbTab & "Alvenaria", linhas(0))
+        Assert.True(Array.IndexOf(linhas, "04010") < 0)
+        Assert.Contains(linhas, Function(l) l.StartsWith("04010" & vbTab) AndAlso Array.IndexOf(linhas, vbTab & "4 - RE-UTILIZADAS") < Array.IndexOf(linhas, l))
+        Dim sco = Array.FindIndex(linhas, Function(l) l.StartsWith("AL 05.05.0100" & vbTab))
+        Assert.Equal("", linhas(sco - 1))
+        Assert.Contains(linhas.Take(sco), Function(l) l.EndsWith("COMPOSTO" & vbTab & "27.13"))
+        Assert.Contains(linhas.Skip(sco), Function(l) l.EndsWith("ADOTADO" & vbTab & "26.40"))
+    End Sub
+
+    ' A budget of the two selected items with quantities 2 and 3.
+    Private Function AbreComOrcamento() As FRMserv
+        Dim f = AbreComSelecao()
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
+        Mid(MatrizPlan(2), 957, 15) = "2"
+        Mid(MatrizPlan(3), 957, 15) = "3"
+        EncheGridPlan()
+        Return f
+    End Function
+
+    <Fact>
+    Sub OrcamentoNoExcel_ComESemComposicoes()
+        Dim f = AbreComOrcamento()
+        f.TextBox21.Text = "Escola"
+        Clica(f, "Button59_Click")
+        Dim linhas = Pasta(1)
+        Assert.Equal("Escola", linhas(0))
+        Assert.Equal("item" & vbTab & "código" & vbTab & "descrição" & vbTab & "unid" & vbTab & "preço unit" & vbTab & "quant" & vbTab & "total", linhas(8))
+        ' The lines as the grid shows them.
+        For r = 0 To 1
+            Assert.Equal(String.Join(vbTab, f.DataGridView4.Rows(r).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value)), linhas(9 + r))
+        Next
+        Assert.StartsWith(vbTab & "12.001.010-0" & vbTab, linhas(9).TrimStart(" "c))
+        Assert.EndsWith(vbTab & "27.13" & vbTab & "2.00" & vbTab & "54.26", linhas(9))
+        Assert.EndsWith("subtotal" & vbTab & f.TextBox18.Text, linhas(12))
+        Assert.Equal(14, linhas.Length)
+        Clica(f, "Button58_Click")
+        Dim todas = Pasta(2)
+        Assert.Equal(linhas, todas.Take(14))
+        Assert.Equal("", todas(14))
+        Assert.StartsWith("12.001.010-0" & vbTab & "Alvenaria", todas(15))
+        Assert.Contains(todas.Skip(16), Function(l) l.StartsWith("AL 05.05.0100" & vbTab & "ALVENARIA"))
+    End Sub
+
+    <Fact>
+    Sub NovoOrcamento_FicaVazio()
+        Dim f = Abre()
+        f.TextBox21.Text = "Escola"
+        f.Label4.Text = "10"
+        f.TextBox18.Text = "5.00"
+        Clica(f, "Button53_Click")
+        Assert.Equal("", f.TextBox21.Text & f.TextBox18.Text & f.TextBox20.Text)
+        Assert.Equal("0", f.Label4.Text)
+        Assert.Equal(Format(Today, "MM/yy"), f.TextBox17.Text)
+        Assert.Equal(1, f.DataGridView4.RowCount)
+        Assert.Equal("", Trim(MatrizPlan(1)) & Trim(MatrizPlan(2)))
+    End Sub
+
+    <Fact>
+    Sub OrcamentoGravadoEAberto_EhOMesmo()
+        Dim f = AbreComOrcamento()
+        f.TextBox21.Text = "Escola"
+        f.Label4.Text = "20"
+        Clica(f, "Button69_Click")
+        Dim total = f.TextBox20.Text
+        Dim antes = MatrizPlan.Cast(Of Object).Skip(1).Select(Function(l) CStr(l)).ToArray()
+        f.GravaOrcamento("obra.orc")
+        Assert.Equal(990 * antes.Length, New FileInfo("obra.orc").Length)
+        ReDim MatrizPlan(5)
+        f.LeOrcamento("obra.orc")
+        Assert.Equal(antes, MatrizPlan.Cast(Of Object).Skip(1).Take(antes.Length).Select(Function(l) CStr(l)).ToArray())
+        Assert.Equal("Escola", f.TextBox21.Text)
+        Assert.Equal("20", f.Label4.Text)
+        Assert.Equal("26.40", f.DataGridView4.Rows(1).Cells(4).Value)
+        Assert.Equal(total, f.TextBox20.Text)
+    End Sub
+
+    <Fact>
+    Sub SelecaoGravadaEAberta_EhAMesma()
+        Dim f = AbreComSelecao()
+        Dim antes = MatrizSel.Take(3).ToArray()
+        f.GravaSelecao("lista.sel")
+        Assert.Equal(40, New FileInfo("lista.sel").Length)
+        ReDim MatrizSel(5)
+        f.LeSelecao("lista.sel")
+        Assert.Equal(antes, MatrizSel.Take(3).ToArray())
+        Assert.Equal("2 itens selecionados", f.Label2.Text)
+        Assert.True(f.Button7.Visible)
+    End Sub
+
+    <Fact>
+    Sub BDI_MudaOTotal()
+        Dim f = Abre()
+        MatrizPlan(2) = Space(990)
+        Mid(MatrizPlan(2), 32, 900) = "item extra"
+        Mid(MatrizPlan(2), 942, 15) = "50"
+        Mid(MatrizPlan(2), 957, 15) = "2"
+        EncheGridPlan()
+        Assert.Equal("100.00", f.TextBox18.Text)
+        f.AlteraBDI("25")
+        Assert.Equal("125.00", f.TextBox20.Text)
+        Assert.Equal("25", Trim(Mid(MatrizPlan(1), 981, 6)))
+    End Sub
+
+    <Fact>
+    Sub EmopExtraCatalogo_AbreOFormulario()
+        Dim f = Abre()
+        Clica(f, "Button56_Click")
+        Dim x As Xemop = Tormeno.My.MyProject.Forms.Xemop
+        Assert.True(x.Visible)
+        ' An item the user records there joins the EMOP 12a catalogue when it is loaded again.
+        Clica(x, "Xemop_Activated")
+        x.TextBox1.Text = "12.001.015-5"
+        x.TextBox2.Text = "ALVENARIA DE PEDRA"
+        x.TextBox3.Text = "M3"
+        x.TextBox4.Text = "80.00"
+        x.TextBox5.Text = "15/12/26"
+        x.Grava()
+        Assert.Equal(300, New FileInfo("Xemop.dcx").Length)
+        CarregaCatalogosEmop()
+        Dim k = AchaRe("12.001.015-5")
+        Assert.True(k > 0)
+        Assert.StartsWith("ALVENARIA DE PEDRA", Mid(EmopSER(k), 13, 200))
+    End Sub
+End Class
