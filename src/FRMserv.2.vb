@@ -14,7 +14,7 @@ Partial Public Class FRMserv
     Friend WithEvents VScrollBar1 As System.Windows.Forms.VScrollBar
     Friend WithEvents ListBox3 As System.Windows.Forms.ListBox
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load, VScrollBar2.Enter
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ArquivoSNP As String
         Dim strr As String
         Dim j As Single

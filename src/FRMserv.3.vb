@@ -111,8 +111,8 @@ Partial Public Class FRMserv
                 If m < 0 Then
                     msg = "Codigo " + resp + " não encontrado"
                     MsgBox(msg, MsgBoxStyle.Exclamation)
-                    RF = -1 * m
-                    EncheQuadroSNP(RF)
+                    RS = -1 * m
+                    EncheQuadroSNP(RS)
                     Exit Sub
                 End If
                 RS = m

@@ -412,8 +412,7 @@ Partial Public Class FRMserv
         m = Mid(m, 3, 2) & Mid(m, 1, 2)
 
         If Val(m) < 1208 Then Call TrocaSistema("E")
-        ' A base month of zero yymm leaves the system unchanged.
-        If Val(m) <> 0 Then Call TrocaSistema("e")
+        If Val(m) >= 1208 Then Call TrocaSistema("e")
     End Sub
 
     Private Sub Button35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button35.Click

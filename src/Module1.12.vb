@@ -30,8 +30,7 @@ Partial Module Module1
                 If cont = 0 Then cont = 1
                 conta = cont + 1
 
-                ' Leaving the Sub here also skips the caption and scroll bar updates below.
-                If conta > UBound(RioSer) Then Exit Sub
+                If conta > UBound(RioSer) Then Exit For
 
                 matriz(conta - RF, 1) = ConfiguraCodSCO(Mid(RioSer(conta), 2, 10))
                 matriz(conta - RF, 2) = Trim(Mid(RioSer(conta), 12, 1800))
@@ -55,7 +54,7 @@ Partial Module Module1
                 If cont <= 0 Then cont = 1
                 conta = cont + 1
 
-                If conta > UBound(EmopSER) Then Exit Sub
+                If conta > UBound(EmopSER) Then Exit For
 
                 matEm(conta - RE, 1) = Mid(EmopSER(conta), 2, 6) + "." + Mid(EmopSER(conta), 8, 5)
                 matEm(conta - RE, 2) = Trim(Mid(EmopSER(conta), 13, 200))
@@ -79,7 +78,7 @@ Partial Module Module1
                 If cont <= 0 Then cont = 1
                 conta = cont + 1
 
-                If conta > LOF(1) / 350 Then Exit Sub
+                If conta > LOF(1) / 350 Then Exit For
 
                 mues = Space(350)
                 ' Reads record number cont from file 1 as a fixed-length 350-character string;
@@ -108,7 +107,7 @@ Partial Module Module1
                 If cont = 0 Then cont = 1
                 conta = cont + 1
 
-                If conta > UBound(SnpServ) Then Exit Sub
+                If conta > UBound(SnpServ) Then Exit For
 
                 matSi(conta - RS, 1) = Trim(Mid(SnpServ(conta), 2, 15))
                 matSi(conta - RS, 2) = Trim(Mid(SnpServ(conta), 17, 300))

@@ -219,8 +219,8 @@ Partial Module Module1
         Recno = Recno + 2
         Matriz(Recno, 2) = "***"
         Matriz(Recno, 6) = "PREÇO"
-        ' The adopted-price row gets no value in column 8.
         Matriz(Recno, 7) = "ADOTADO"
+        Matriz(Recno, 8) = p
 
 
         ' Matriz has more rows than are filled. Copying stops at the third row in a row with blank

@@ -86,6 +86,27 @@ Public Class CatalogoTests
         Assert.Equal("300.2300", f.DataGridView2.Rows(r).Cells(4).Value)
     End Sub
 
+    <Fact>
+    Sub PaginasDoCatalogo_BarraEmopMesDaListaEPrecoAdotado13a()
+        Dim f = Abre()
+        Clica(f, "Button25_Click")
+        ' The bar takes the focus (its Enter event).
+        GetType(Control).GetMethod("OnEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.VScrollBar2, New Object() {EventArgs.Empty})
+        Assert.Equal("AL 05.05.0050", f.TextBox1.Text)
+        ' Page 2's EMOP button from SINAPI at an EMOP month before 1208 opens 12a.
+        Clica(f, "Button11_Click")
+        Clica(f, "Button36_Click")
+        Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
+        f.VScrollBar2.Value = 2
+        f.TabControl1.SelectedIndex = 1
+        Assert.Equal("preços 11/10", f.TextBox9.Text)
+        f.TabControl1.SelectedIndex = 0
+        EscolheMes(f, "2013/03")
+        f.TabControl1.SelectedIndex = 3
+        Assert.Equal("12.001.0010-0", f.TextBox14.Text)
+        Assert.Equal("32.92", Trim(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value))
+    End Sub
+
     ' The composed price that the composition grid shows.
     Private Function Composto(ByVal f As FRMserv) As String
         Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
