@@ -111,7 +111,7 @@ Partial Public Class FRMserv
         If Len(n) = 13 And Mid(n, 3, 1) = " " Then
             ' The entry's own base month is restored before switching, so the item is shown with
             ' the prices it was selected under.
-            MesbaseF = Trim(Mid(MatrizSel(RSel), 16, 5))
+            If MesbaseF <> Trim(Mid(MatrizSel(RSel), 16, 5)) Then MesbaseF = Trim(Mid(MatrizSel(RSel), 16, 5)) : CarregaSCO()
             If Sistema <> "F" Then Call TrocaSistema("F")
             RF = AchaRF(n)
             EncheQuadroSCO(RF)
@@ -146,7 +146,7 @@ Partial Public Class FRMserv
 
         ' Any code not matching the shapes above is treated as SINAPI.
         If Sistema <> "S" Then Call TrocaSistema("S")
-        MesbaseS = Trim(Mid(MatrizSel(RSel), 16, 5))
+        If MesbaseS <> Trim(Mid(MatrizSel(RSel), 16, 5)) Then MesbaseS = Trim(Mid(MatrizSel(RSel), 16, 5)) : CarregaSinapi()
         RS = AchaRS(n)
         EncheQuadroSNP(RS)
         VScrollBar2.Value = RS
@@ -167,12 +167,14 @@ Partial Public Class FRMserv
         ' Uses the same code-shape tests as the previous-item button, but checks the 12-character
         ' EMOP form before the 13-character one.
         If Len(n) = 13 And Mid(n, 3, 1) = " " Then
+            If MesbaseF <> Trim(Mid(MatrizSel(RSel), 16, 5)) Then MesbaseF = Trim(Mid(MatrizSel(RSel), 16, 5)) : CarregaSCO()
             If Sistema <> "F" Then Call TrocaSistema("F")
             RF = AchaRF(n)
             EncheQuadroSCO(RF)
             Exit Sub
         End If
         If Len(n) = 12 And Mid(n, 11, 1) = "-" Then
+            MesbaseE = Trim(Mid(MatrizSel(RSel), 16, 5))
             If Sistema <> "E" Then Call TrocaSistema("E")
             RE = AchaRe(n)
             EncheQuadroEmop(RE)
@@ -180,6 +182,7 @@ Partial Public Class FRMserv
             Exit Sub
         End If
         If Len(n) = 13 And Mid(n, 12, 1) = "-" Then
+            MesbaseE = Trim(Mid(MatrizSel(RSel), 16, 5))
             Call AbreArquivosEmop13a()
             If Sistema <> "e" Then Call TrocaSistema("e")
             RE = AchaRe(n)
@@ -188,6 +191,7 @@ Partial Public Class FRMserv
             Exit Sub
         End If
         If Sistema <> "S" Then Call TrocaSistema("S")
+        If MesbaseS <> Trim(Mid(MatrizSel(RSel), 16, 5)) Then MesbaseS = Trim(Mid(MatrizSel(RSel), 16, 5)) : CarregaSinapi()
         RS = AchaRS(n)
         EncheQuadroSNP(RS)
         VScrollBar2.Value = RS
@@ -376,6 +380,7 @@ Partial Public Class FRMserv
             Call CarregaSCO()
             TextBox9.Text = "preços " & ms
             RF = AchaRF(TextBox1.Text)
+            EncheQuadroSCO(RF)
             GridElemF = False
 
         End If
@@ -384,6 +389,7 @@ Partial Public Class FRMserv
             Call CarregaSinapi()
             TextBox9.Text = "preços "
             RS = AchaRS(TextBox1.Text)
+            EncheQuadroSNP(RS)
             GridElemS = False
         End If
         ' Both grids are refilled after any month change so they show the new prices.

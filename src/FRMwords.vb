@@ -258,7 +258,7 @@ Public Class FRMwords
         Dim i As Integer
         ' Slots start at 1; a repeated item is added only if the user confirms.
         For i = 1 To UBound(MatrizSel)
-            If Trim(MatrizSel(i)) = Trim(FRMserv.TextBox1.Text) Then
+            If Trim(Mid(MatrizSel(i), 1, 15)) = Trim(FRMserv.TextBox1.Text) Then
                 If MsgBox("Este item já está selecionado. Repete ?", vbYesNo) = vbNo Then Exit Sub
             End If
         Next
@@ -273,7 +273,10 @@ Public Class FRMwords
         If RSel > UBound(MatrizSel) Then
             ReDim Preserve MatrizSel(RSel)
         End If
-        MatrizSel(RSel) = FRMserv.TextBox1.Text
+        MatrizSel(RSel) = Space(20)
+        Mid(MatrizSel(RSel), 1, 15) = FRMserv.TextBox1.Text
+        Dim tmp As String = Trim(FRMserv.TextBox2.Text)
+        Mid(MatrizSel(RSel), 16, 5) = Mid(tmp, Len(tmp) - 6, 2) & Mid(tmp, Len(tmp) - 1, 2)
         FRMserv.Button7.Visible = True
         FRMserv.Button8.Visible = True
         FRMserv.Label1.Visible = True

@@ -466,18 +466,24 @@ PROX:
 
     ''' <summary>
     ''' One sheet with a row per selected code, up to the first blank slot: code, month base kept
-    ''' with it, description, unit and price.
+    ''' with it, description, unit and price at that month. The months in use are put back after.
     ''' </summary>
     Sub ArquivoSelNoExcel()
         Dim xlApp As Excel.Application
         Dim i As Integer
-        Dim cod, des, unid, prix As String
+        Dim cod, des, unid, prix, mes As String
+        Dim mesE As String = MesbaseE, mesF As String = MesbaseF, mesS As String = MesbaseS
         If Trim(MatrizSel(1)) = "" Then MsgBox("Nenhum item selecionado") : Exit Sub
         xlApp = CreateObject("Excel.Application")
         xlApp.Workbooks.Add()
         For i = 1 To UBound(MatrizSel)
             If Trim(MatrizSel(i)) = "" Then Exit For
             cod = Trim(Mid(MatrizSel(i), 1, 15))
+            mes = Trim(Mid(MatrizSel(i), 16, 5))
+            If EhCodEmop(cod) Then MesbaseE = mes
+            If EhCodEmop(cod) And Len(cod) = 13 Then AbreArquivosEmop13a()
+            If EhCodSCO(cod) And mes <> MesbaseF Then MesbaseF = mes : CarregaSCO()
+            If EhCodSINAPI(cod) And mes <> MesbaseS Then MesbaseS = mes : CarregaSinapi()
             des = "" : unid = "" : prix = ""
             AchaServico(cod, des, unid, prix)
             xlApp.Range("A" & i).Value = cod
@@ -486,6 +492,10 @@ PROX:
             xlApp.Range("D" & i).Value = unid
             xlApp.Range("E" & i).Value = prix
         Next
+        MesbaseE = mesE
+        If MesbaseF <> mesF Then MesbaseF = mesF : CarregaSCO()
+        If MesbaseS <> mesS Then MesbaseS = mesS : CarregaSinapi()
+        If Sistema = "e" Then AbreArquivosEmop13a()
         xlApp.Visible = True
         xlApp = Nothing
     End Sub

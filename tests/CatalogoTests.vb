@@ -179,6 +179,59 @@ Public Class CatalogoTests
     End Sub
 
     <Fact>
+    Sub Selecao_CadaItemVoltaNoMesEmQueFoiSelecionado()
+        Dim f = Abre()
+        Dim w As FRMwords = Tormeno.My.MyProject.Forms.FRMwords
+        w.TextBox1.Text = "pintura"
+        w.TextBox2.Text = "látex"
+        Clica(w, "Button1_Click")
+        Clica(w, "Button2_Click")
+        Assert.Equal("17.017.010-0   1110 ", MatrizSel(1))
+        EscolheMes(f, "2011/11")
+        f.VScrollBar2.Value = 3
+        Clica(f, "Button24_Click")
+        EscolheMes(f, "2013/03")
+        Clica(f, "Button24_Click")
+        Clica(f, "Button7_Click")
+        Clica(f, "Button7_Click")
+        Assert.Equal("17.017.010-0", f.TextBox1.Text)
+        Assert.Equal("R$ 6.65", f.TextBox6.Text)
+        Clica(f, "Button8_Click")
+        Assert.Equal("12.001.020-0", f.TextBox1.Text)
+        Assert.Equal("R$ 50.82", f.TextBox6.Text)
+        Clica(f, "Button8_Click")
+        Assert.Equal("sistema EMOP 13a", f.TextBox5.Text)
+        Assert.Equal("preços 03/2013", f.TextBox2.Text)
+    End Sub
+
+    <Fact>
+    Sub SelecaoSco_PrecoDoMesDoItemNoQuadroENaPlanilha()
+        Dim f = Abre()
+        Clica(f, "Button25_Click")
+        f.VScrollBar2.Value = 2
+        Clica(f, "Button24_Click")
+        EscolheMes(f, "2011/11")
+        f.VScrollBar2.Value = 3
+        Clica(f, "Button24_Click")
+        EscolheMes(f, "2010/11")
+        Clica(f, "Button9_Click_1")
+        Dim linhas = Pasta(1)
+        Assert.StartsWith("AL 05.05.0100" & vbTab & "1110", linhas(0))
+        Assert.EndsWith(vbTab & "26.40", linhas(0))
+        Assert.StartsWith("AL 05.05.0150" & vbTab & "1111", linhas(1))
+        Assert.EndsWith(vbTab & "49.83", linhas(1))
+        ' The month in use is back, tables and all.
+        f.VScrollBar2.Value = 2
+        Assert.Equal("R$ 26.40", f.TextBox6.Text)
+        Clica(f, "Button8_Click")
+        Assert.Equal("AL 05.05.0150", f.TextBox1.Text)
+        Assert.Equal("R$ 49.83", f.TextBox6.Text)
+        Clica(f, "Button7_Click")
+        Assert.Equal("R$ 26.40", f.TextBox6.Text)
+        Assert.Equal("preços 11/2010", f.TextBox2.Text)
+    End Sub
+
+    <Fact>
     Sub Selecao_AnteriorEProximoVoltamAosItens()
         Dim f = Abre()
         Clica(f, "Button24_Click")
