@@ -61,7 +61,7 @@ Partial Public Class FRMserv
             INDEX1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(4).Value))
             TOT1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(5).Value))
             ' A fully blank row stops reading only from the third grid row on. Blank rows 0 and 1
-            ' are skipped. INDEX1 is not part of the blank test.
+            ' are skipped. INDEX1 is not part of the blank test. The last grid row ends it too.
             If CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" And n > 1 Then Exit Do
             If Not CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" Then
                 v = v + 1
@@ -79,7 +79,7 @@ Partial Public Class FRMserv
             End If
             n = n + 1
 
-        Loop
+        Loop While n < DataGridView4.RowCount
         MatrizPlan(1) = Space(990)
         Mid(MatrizPlan(1), 1, 280) = TextBox21.Text
         Mid(MatrizPlan(1), 281, 280) = TextBox22.Text
@@ -90,9 +90,9 @@ Partial Public Class FRMserv
         Mid(MatrizPlan(1), 987, 4) = Mid(TextBox17.Text, 1, 2) & Mid(TextBox17.Text, 4, 2)
         Mid(MatrizPlan(1), 981, 6) = Label4.Text
 
-        ' Cuts off lines left from the old contents. With no items, only the header remains at
-        ' index 1.
-        ReDim Preserve MatrizPlan(v)
+        ' Cuts off lines left from the old contents. With no items, the header at index 1 and a
+        ' blank line at index 2 remain.
+        ReDim Preserve MatrizPlan(Math.Max(v, 2))
     End Sub
 
     ''' <summary>

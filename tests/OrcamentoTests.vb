@@ -209,4 +209,16 @@ Public Class OrcamentoTests
         Assert.True(k > 0)
         Assert.StartsWith("ALVENARIA DE PEDRA", Mid(EmopSER(k), 13, 200))
     End Sub
+
+    ' Issue 9: Enter, an empty budget, the header on inclusion, cents.
+    <Fact>
+    Sub OrcamentoVazio_BDIRecalculaENovo()
+        Dim f = Abre()
+        f.AlteraBDI("25")
+        Clica(f, "Button69_Click")
+        Assert.Equal("25", f.Label4.Text)
+        Assert.Equal("0.00 0.00", f.TextBox18.Text & " " & f.TextBox20.Text)
+        Clica(f, "Button53_Click")
+        Assert.Equal("0", f.Label4.Text)
+    End Sub
 End Class
