@@ -172,7 +172,7 @@ Partial Module Module1
         FRMserv.TextBox17.Text = Mid(MatrizPlan(1), 987, 2) + "/" + Mid(MatrizPlan(1), 989, 2)
 
 
-        Dim valtotal, percant As Single
+        Dim valtotal, percant As Decimal
 
 
         For Nplan = 2 To UBound(MatrizPlan)
@@ -200,9 +200,9 @@ Partial Module Module1
             a4 = PontoInvezDeVirgula(a4)
             a3 = PontoInvezDeVirgula(a3)
 
-            Dim valitem As Single
+            Dim valitem As Decimal
 
-            valitem = XVal(a4) * XVal(a3)
+            valitem = CDec(XVal(a4)) * CDec(XVal(a3))
 
             ' Truncates to cents rather than rounding, e.g. 2.5 × 3.99 = 9.975 gives 9.97;
             ' valtotal sums these truncated amounts.

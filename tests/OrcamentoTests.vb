@@ -221,4 +221,18 @@ Public Class OrcamentoTests
         Clica(f, "Button53_Click")
         Assert.Equal("0", f.Label4.Text)
     End Sub
+
+    <Fact>
+    Sub TotalDaLinha_CortadoEmCentavosSemErroBinario()
+        Dim f = Abre()
+        For Each l In {"2|26.40|3", "3|3.99|2.5"}
+            Dim c = l.Split("|"c)
+            MatrizPlan(c(0)) = Space(990)
+            Mid(MatrizPlan(c(0)), 32, 900) = "item extra"
+            Mid(MatrizPlan(c(0)), 942, 15) = c(1)
+            Mid(MatrizPlan(c(0)), 957, 15) = c(2)
+        Next
+        EncheGridPlan()
+        Assert.Equal("79.20 9.97", f.DataGridView4.Rows(0).Cells(6).Value & " " & f.DataGridView4.Rows(1).Cells(6).Value)
+    End Sub
 End Class
