@@ -294,9 +294,9 @@ Partial Public Class FRMserv
     Private Sub DataGridView4_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView4.CellValueChanged
 
         If Recalc = True Then
-            ' repoe o array com os valores da grid , para recalcular em cascata
-            recompoeMatrizPlan()
-            EncheGridPlan()
+            ' repoe o array com os valores da grid , para recalcular em cascata, as re-calcula does;
+            ' it runs once the grid has ended the edit, as refilling the grid during it fails.
+            BeginInvoke(New EventHandler(AddressOf Button69_Click), Me, EventArgs.Empty)
         End If
 
 

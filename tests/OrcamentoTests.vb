@@ -212,6 +212,21 @@ Public Class OrcamentoTests
 
     ' Issue 9: Enter, an empty budget, the header on inclusion, cents.
     <Fact>
+    Sub QuantidadeDigitadaComEnter_RecalculaALinha()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
+        Dim g = f.DataGridView4
+        g.CurrentCell = g.Rows(0).Cells(5)
+        g.BeginEdit(True)
+        g.EditingControl.Text = "10"
+        g.GetType().GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Enter)})
+        Application.DoEvents()
+        Assert.Equal("271.30", g.Rows(0).Cells(6).Value)
+        Assert.Equal("271.30", f.TextBox18.Text)
+    End Sub
+
+    <Fact>
     Sub OrcamentoVazio_BDIRecalculaENovo()
         Dim f = Abre()
         f.AlteraBDI("25")
