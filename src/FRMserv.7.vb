@@ -198,6 +198,8 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox5.SelectedIndexChanged
+        ' The header, the BDI and grid edits on the page go to MatrizPlan before it is refilled.
+        recompoeMatrizPlan()
         Dim msg As String, i As Integer, texto As String, Tipo As String
         If ListBox5.Text = "abandona" Then
             ListBox5.Visible = False

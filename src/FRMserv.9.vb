@@ -242,6 +242,7 @@ Partial Public Class FRMserv
     ''' </summary>
     Private Sub ListBox6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox6.Click
         'coloca titulo no orçamento
+        recompoeMatrizPlan()
         Dim Str As String
         Dim Str2 As String
         Dim matrizaux(UBound(MatrizPlan) + 1) As Object

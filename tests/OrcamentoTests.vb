@@ -238,6 +238,17 @@ Public Class OrcamentoTests
     End Sub
 
     <Fact>
+    Sub CabecalhoDigitado_FicaAoIncluirItem()
+        Dim f = Abre()
+        f.TextBox21.Text = "Escola"
+        f.Label4.Text = "10"
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui item " & f.TextBox1.Text
+        Assert.Equal(f.TextBox1.Text, f.DataGridView4.Rows(0).Cells(1).Value)
+        Assert.Equal("Escola 10", f.TextBox21.Text & " " & f.Label4.Text)
+    End Sub
+
+    <Fact>
     Sub TotalDaLinha_CortadoEmCentavosSemErroBinario()
         Dim f = Abre()
         For Each l In {"2|26.40|3", "3|3.99|2.5"}
