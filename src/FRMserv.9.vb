@@ -202,7 +202,7 @@ Partial Public Class FRMserv
 
                 If Not Str = "n/enc" Then
                     n = AchaRS(Trim(Mid(MatrizPlan(I1), 17, 15)))
-                    Str = Mid(SnpServ(RS), 327, 15)
+                    If n > 0 Then Str = Mid(SnpServ(n), 327, 15) Else Str = "n/enc"
                 End If
                 If Not Str = "n/enc" Then
                     Mid(MatrizPlan(I1), 942, 15) = Space(15)
@@ -217,6 +217,9 @@ Partial Public Class FRMserv
         MesbaseE = MesE
         MesbaseF = MesF
         MesbaseS = MesS
+        ' e as tabelas SCO e SINAPI desses meses
+        If TemSco Then CarregaSCO()
+        If TemSinapi Then CarregaSinapi()
         ProgressBar1.Value = 95
         EncheGridPlan()
         ProgressBar1.Value = 100
