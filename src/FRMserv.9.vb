@@ -61,7 +61,7 @@ Partial Public Class FRMserv
             INDEX1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(4).Value))
             TOT1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(5).Value))
             ' A fully blank row stops reading only from the third grid row on. Blank rows 0 and 1
-            ' are skipped. INDEX1 is not part of the blank test.
+            ' are skipped. INDEX1 is not part of the blank test. The last grid row ends it too.
             If CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" And n > 1 Then Exit Do
             If Not CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" Then
                 v = v + 1
@@ -79,7 +79,7 @@ Partial Public Class FRMserv
             End If
             n = n + 1
 
-        Loop
+        Loop While n < DataGridView4.RowCount
         MatrizPlan(1) = Space(990)
         Mid(MatrizPlan(1), 1, 280) = TextBox21.Text
         Mid(MatrizPlan(1), 281, 280) = TextBox22.Text
@@ -90,9 +90,9 @@ Partial Public Class FRMserv
         Mid(MatrizPlan(1), 987, 4) = Mid(TextBox17.Text, 1, 2) & Mid(TextBox17.Text, 4, 2)
         Mid(MatrizPlan(1), 981, 6) = Label4.Text
 
-        ' Cuts off lines left from the old contents. With no items, only the header remains at
-        ' index 1.
-        ReDim Preserve MatrizPlan(v)
+        ' Cuts off lines left from the old contents. With no items, the header at index 1 and a
+        ' blank line at index 2 remain.
+        ReDim Preserve MatrizPlan(Math.Max(v, 2))
     End Sub
 
     ''' <summary>
@@ -202,7 +202,7 @@ Partial Public Class FRMserv
 
                 If Not Str = "n/enc" Then
                     n = AchaRS(Trim(Mid(MatrizPlan(I1), 17, 15)))
-                    Str = Mid(SnpServ(RS), 327, 15)
+                    If n > 0 Then Str = Mid(SnpServ(n), 327, 15) Else Str = "n/enc"
                 End If
                 If Not Str = "n/enc" Then
                     Mid(MatrizPlan(I1), 942, 15) = Space(15)
@@ -217,6 +217,9 @@ Partial Public Class FRMserv
         MesbaseE = MesE
         MesbaseF = MesF
         MesbaseS = MesS
+        ' e as tabelas SCO e SINAPI desses meses
+        If TemSco Then CarregaSCO()
+        If TemSinapi Then CarregaSinapi()
         ProgressBar1.Value = 95
         EncheGridPlan()
         ProgressBar1.Value = 100
@@ -242,6 +245,7 @@ Partial Public Class FRMserv
     ''' </summary>
     Private Sub ListBox6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox6.Click
         'coloca titulo no orçamento
+        recompoeMatrizPlan()
         Dim Str As String
         Dim Str2 As String
         Dim matrizaux(UBound(MatrizPlan) + 1) As Object
@@ -294,9 +298,9 @@ Partial Public Class FRMserv
     Private Sub DataGridView4_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView4.CellValueChanged
 
         If Recalc = True Then
-            ' repoe o array com os valores da grid , para recalcular em cascata
-            recompoeMatrizPlan()
-            EncheGridPlan()
+            ' repoe o array com os valores da grid , para recalcular em cascata, as re-calcula does;
+            ' it runs once the grid has ended the edit, as refilling the grid during it fails.
+            BeginInvoke(New EventHandler(AddressOf Button69_Click), Me, EventArgs.Empty)
         End If
 
 

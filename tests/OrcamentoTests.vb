@@ -209,4 +209,56 @@ Public Class OrcamentoTests
         Assert.True(k > 0)
         Assert.StartsWith("ALVENARIA DE PEDRA", Mid(EmopSER(k), 13, 200))
     End Sub
+
+    ' Issue 9: Enter, an empty budget, the header on inclusion, cents.
+    <Fact>
+    Sub QuantidadeDigitadaComEnter_RecalculaALinha()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
+        Dim g = f.DataGridView4
+        g.CurrentCell = g.Rows(0).Cells(5)
+        g.BeginEdit(True)
+        g.EditingControl.Text = "10"
+        g.GetType().GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Enter)})
+        Application.DoEvents()
+        Assert.Equal("271.30", g.Rows(0).Cells(6).Value)
+        Assert.Equal("271.30", f.TextBox18.Text)
+    End Sub
+
+    <Fact>
+    Sub OrcamentoVazio_BDIRecalculaENovo()
+        Dim f = Abre()
+        f.AlteraBDI("25")
+        Clica(f, "Button69_Click")
+        Assert.Equal("25", f.Label4.Text)
+        Assert.Equal("0.00 0.00", f.TextBox18.Text & " " & f.TextBox20.Text)
+        Clica(f, "Button53_Click")
+        Assert.Equal("0", f.Label4.Text)
+    End Sub
+
+    <Fact>
+    Sub CabecalhoDigitado_FicaAoIncluirItem()
+        Dim f = Abre()
+        f.TextBox21.Text = "Escola"
+        f.Label4.Text = "10"
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui item " & f.TextBox1.Text
+        Assert.Equal(f.TextBox1.Text, f.DataGridView4.Rows(0).Cells(1).Value)
+        Assert.Equal("Escola 10", f.TextBox21.Text & " " & f.Label4.Text)
+    End Sub
+
+    <Fact>
+    Sub TotalDaLinha_CortadoEmCentavosSemErroBinario()
+        Dim f = Abre()
+        For Each l In {"2|26.40|3", "3|3.99|2.5"}
+            Dim c = l.Split("|"c)
+            MatrizPlan(c(0)) = Space(990)
+            Mid(MatrizPlan(c(0)), 32, 900) = "item extra"
+            Mid(MatrizPlan(c(0)), 942, 15) = c(1)
+            Mid(MatrizPlan(c(0)), 957, 15) = c(2)
+        Next
+        EncheGridPlan()
+        Assert.Equal("79.20 9.97", f.DataGridView4.Rows(0).Cells(6).Value & " " & f.DataGridView4.Rows(1).Cells(6).Value)
+    End Sub
 End Class
