@@ -1,17 +1,11 @@
 Public Class Xemop
     Dim ArqX As String
     Dim RX As Integer
-    Private Sub Xemop_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        If TextBox5.Text = "" Then TextBox5.Text = Today()
+    Private Sub Xemop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        If TextBox5.Text = "" Then TextBox5.Text = Mid(Today, 1, 6) & Mid(Today, 9, 2)
         ArqX = Diretorio & "\Xemop.dcx"
-        ' Every activation goes back to record 1, so returning to this form always shows the first
-        ' item.
         RX = 1
         CarregaX()
-    End Sub
-
-    Private Sub Xemop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-
     End Sub
     Sub CarregaX()
         Dim Sx As String

@@ -190,23 +190,33 @@ Public Class OrcamentoTests
     End Sub
 
     <Fact>
-    Sub EmopExtraCatalogo_AbreOFormulario()
+    Sub EmopExtraCatalogo_GravaItensEmOrdem()
         Dim f = Abre()
         Clica(f, "Button56_Click")
         Dim x As Xemop = Tormeno.My.MyProject.Forms.Xemop
         Assert.True(x.Visible)
-        ' An item the user records there joins the EMOP 12a catalogue when it is loaded again.
-        Clica(x, "Xemop_Activated")
-        x.TextBox1.Text = "12.001.015-5"
-        x.TextBox2.Text = "ALVENARIA DE PEDRA"
-        x.TextBox3.Text = "M3"
-        x.TextBox4.Text = "80.00"
-        x.TextBox5.Text = "15/12/26"
-        x.Grava()
-        Assert.Equal(300, New FileInfo("Xemop.dcx").Length)
+        Assert.Equal(8, Len(x.TextBox5.Text))
+        ' Items saved with "novo" between them follow one another, although the form is activated
+        ' again after each save's message; the first one keeps the date the form starts with.
+        Dim codigos = {"12.001.015-5", "12.001.016-6", "12.001.017-7"}
+        For Each c In codigos
+            If c <> codigos(0) Then Clica(x, "Button3_Click")
+            x.TextBox1.Text = c
+            x.TextBox2.Text = "ALVENARIA " & c
+            x.TextBox3.Text = "M3"
+            x.TextBox4.Text = "80.00"
+            x.Grava()
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(x, {EventArgs.Empty})
+        Next
+        Assert.Equal(900, New FileInfo("Xemop.dcx").Length)
+        For Each passo In {"Button7_Click 1", "Button7_Click 0", "Button8_Click 1", "Button8_Click 2", "Button8_Click 2"}
+            Clica(x, passo.Split(" ")(0))
+            Assert.Equal(codigos(passo.Split(" ")(1)), x.TextBox1.Text)
+        Next
+        ' The items join the EMOP 12a catalogue when it is loaded again.
         CarregaCatalogosEmop()
-        Dim k = AchaRe("12.001.015-5")
-        Assert.True(k > 0)
-        Assert.StartsWith("ALVENARIA DE PEDRA", Mid(EmopSER(k), 13, 200))
+        For Each c In codigos
+            Assert.StartsWith("ALVENARIA " & c, Mid(EmopSER(AchaRe(c)), 13, 200))
+        Next
     End Sub
 End Class
