@@ -62,11 +62,13 @@ Public Class Xemop
         If PadraoEmop(m) = False Then
             MsgBox("Código fora do padrão Emop.Use nn.nnn.nnn-n sendo ultimo digito maior que 4")
             ItemNovo()
+            Exit Sub
         End If
         ' Character 12 is the final digit of nn.nnn.nnn-n, and it must be 5 to 9.
         If XVal(Mid(m, 12, 1)) < 5 Then
             MsgBox("Último algarismo do código deve ser maior que 4")
             ItemNovo()
+            Exit Sub
         End If
 
         If Len(Sd) > 200 Then
@@ -74,18 +76,21 @@ Public Class Xemop
             "Sua descrição tem " & Len(Sd) & " caracteres"
             MsgBox(Ma)
             ItemNovo()
+            Exit Sub
         End If
 
         For L = 1 To Len(I)
             If Mid(I, L, 1) = "," Then
                 MsgBox("preço: Use PONTO no lugar da VIRGULA")
                 ItemNovo()
+                Exit Sub
             End If
         Next L
         ' The date must be exactly dd/mm/aa, 8 characters with slashes at positions 3 and 6.
         If Len(D) <> 8 Or Mid(D, 3, 1) <> "/" Or Mid(D, 6, 1) <> "/" Then
             MsgBox("Data fora do padrão. Use dd/mm/aa")
             ItemNovo()
+            Exit Sub
         End If
 
         FileClose(1)
