@@ -1,17 +1,11 @@
 Public Class Xemop
     Dim ArqX As String
     Dim RX As Integer
-    Private Sub Xemop_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        If TextBox5.Text = "" Then TextBox5.Text = Today()
+    Private Sub Xemop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        If TextBox5.Text = "" Then TextBox5.Text = Mid(Today, 1, 6) & Mid(Today, 9, 2)
         ArqX = Diretorio & "\Xemop.dcx"
-        ' Every activation goes back to record 1, so returning to this form always shows the first
-        ' item.
         RX = 1
         CarregaX()
-    End Sub
-
-    Private Sub Xemop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-
     End Sub
     Sub CarregaX()
         Dim Sx As String
@@ -68,11 +62,13 @@ Public Class Xemop
         If PadraoEmop(m) = False Then
             MsgBox("Código fora do padrão Emop.Use nn.nnn.nnn-n sendo ultimo digito maior que 4")
             ItemNovo()
+            Exit Sub
         End If
         ' Character 12 is the final digit of nn.nnn.nnn-n, and it must be 5 to 9.
         If XVal(Mid(m, 12, 1)) < 5 Then
             MsgBox("Último algarismo do código deve ser maior que 4")
             ItemNovo()
+            Exit Sub
         End If
 
         If Len(Sd) > 200 Then
@@ -80,18 +76,21 @@ Public Class Xemop
             "Sua descrição tem " & Len(Sd) & " caracteres"
             MsgBox(Ma)
             ItemNovo()
+            Exit Sub
         End If
 
         For L = 1 To Len(I)
             If Mid(I, L, 1) = "," Then
                 MsgBox("preço: Use PONTO no lugar da VIRGULA")
                 ItemNovo()
+                Exit Sub
             End If
         Next L
         ' The date must be exactly dd/mm/aa, 8 characters with slashes at positions 3 and 6.
         If Len(D) <> 8 Or Mid(D, 3, 1) <> "/" Or Mid(D, 6, 1) <> "/" Then
             MsgBox("Data fora do padrão. Use dd/mm/aa")
             ItemNovo()
+            Exit Sub
         End If
 
         FileClose(1)
