@@ -25,9 +25,9 @@ Partial Public Class FRMserv
         Dim sinapiOk As Integer = 0
         Dim valor As Double
 
-        ' MatrizPlan(1) is the header record and MatrizPlan(2) the first item; if both are blank,
-        ' no budget is loaded.
-        If Trim(CStr(MatrizPlan(1))) + Trim(CStr(MatrizPlan(2))) = "" Then
+        ' MatrizPlan(1) is the header record, always written by recompoeMatrizPlan, and
+        ' MatrizPlan(2) the first item; if it is blank, the budget has no lines.
+        If Trim(CStr(MatrizPlan(2))) = "" Then
             MsgBox("Nenhum orçamento carregado. Impossível prosseguir.")
             Exit Sub
         End If
@@ -329,7 +329,7 @@ Partial Public Class FRMserv
             End If
 
             j = j + 1
-        Loop
+        Loop While j < DataGridView4.RowCount
 
         MatrizPlan(1) = Space(990)
         'montando o cabeçalho da matriz plan
@@ -347,8 +347,8 @@ Partial Public Class FRMserv
         Mid$(MatrizPlan(1), 981, 6) = Label4.Text
 
         ' The array is cut to the last written item, so records left over past the deleted line
-        ' are dropped.
-        ReDim Preserve MatrizPlan(i)
+        ' are dropped. With no items left, the header and a blank line at index 2 remain.
+        ReDim Preserve MatrizPlan(Math.Max(i, 2))
 
         'mostrando o grid
         EncheGridPlan()

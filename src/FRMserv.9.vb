@@ -220,6 +220,8 @@ Partial Public Class FRMserv
         ' e as tabelas SCO e SINAPI desses meses
         If TemSco Then CarregaSCO()
         If TemSinapi Then CarregaSinapi()
+        ' CarregaSCO and CarregaSinapi close file 1, which EMOP 13a keeps open.
+        If Sistema = "e" Then AbreArquivosEmop13a()
         ProgressBar1.Value = 95
         EncheGridPlan()
         ProgressBar1.Value = 100

@@ -54,6 +54,24 @@ Friend Module Apoio
         Return -1
     End Function
 
+    ' Runs acao while the message and input boxes it opens are answered as a user would: OK on a
+    ' message box, the next text typed and OK on an input box.
+    Sub Responde(ByVal acao As Action, ParamArray textos() As String)
+        Dim fila As New Queue(Of String)(textos)
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each caixa In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                       For Each texto In caixa.Controls.OfType(Of TextBox)()
+                                           texto.Text = fila.Dequeue()
+                                       Next
+                                       caixa.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+            t.Start()
+            acao()
+        End Using
+    End Sub
+
     ' The rows of the PastaN.txt that the Excel stand-in wrote in the current folder, without the
     ' empty cells that pad each row to the sheet's width.
     Function Pasta(ByVal n As Integer) As String()

@@ -271,4 +271,41 @@ Public Class OrcamentoTests
         EncheGridPlan()
         Assert.Equal("79.20 9.97", f.DataGridView4.Rows(0).Cells(6).Value & " " & f.DataGridView4.Rows(1).Cells(6).Value)
     End Sub
+
+    ' Issue 13: deleting the last line, an empty budget, 13a after "muda mês".
+    <Fact>
+    Sub ExcluiItemEInsumos_OrcamentoVazioOuDeUmaLinha()
+        Dim f = Abre()
+        Dim g = f.DataGridView4
+        ' An empty budget, whose grid has one row: nothing is deleted, and its inputs stop at the
+        ' program's own message.
+        g.CurrentCell = g.Rows(0).Cells(1)
+        Responde(Sub() Clica(f, "Button63_Click"))
+        Responde(Sub() Clica(f, "Button64_Click"))
+        Assert.Equal(0, f.TabControl1.SelectedIndex)
+        ' Its only line deleted, a budget is empty and keeps its header.
+        f.TextBox21.Text = "Escola"
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui item 12.001.005-0"
+        g.CurrentCell = g.Rows(0).Cells(1)
+        Responde(Sub() Clica(f, "Button63_Click"))
+        Assert.Equal("", Trim(g.Rows(0).Cells(1).Value) & Trim(MatrizPlan(2)))
+        Assert.Equal("Escola 0.00", f.TextBox21.Text & " " & f.TextBox18.Text)
+    End Sub
+
+    <Fact>
+    Sub MudaMesComLinhaSco_Emop13aContinuaAberto()
+        Dim f = AbreComSelecao()
+        Clica(f, "Button10_Click")
+        EscolheMes(f, "2013/03")
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
+        Responde(Sub() Clica(f, "Button67_Click"), "1111")
+        Assert.Equal("11/11", f.TextBox17.Text)
+        Assert.Equal("27.80", f.DataGridView4.Rows(1).Cells(4).Value)
+        ' Page 2's bar steps through 13a.
+        f.TabControl1.SelectedIndex = 1
+        f.VScrollBar1.Value = 4
+        Assert.Equal("12.005.0010-0", f.TextBox1.Text)
+    End Sub
 End Class
