@@ -159,11 +159,11 @@ Partial Module Module1
         CodigoCompleto = codServ
 
 
-        ' Saves the current composition before MatrizCompo is reloaded. CR's consumption is read
-        ' from columns 17 to 33 of its row.
+        ' Saves the current composition before MatrizCompo is reloaded. CR's consumption is its
+        ' row's coefficient (columns 17 to 33) with the row's loss % (columns 34 to 50).
         For j = 1 To 1000
             derp(j) = MatrizCompo(j)
-            If Trim((Mid(derp(j), 2, 15))) = CR Then Consumo = Mid(derp(j), 17, 17)
+            If Trim((Mid(derp(j), 2, 15))) = CR Then Consumo = Str(XVal(Mid(derp(j), 17, 17)) * (1 + XVal(Mid(derp(j), 34, 17)) / 100))
         Next
 
 
@@ -254,8 +254,10 @@ Partial Module Module1
 
         Array.Sort(MatrizCompo)
 
-        ' For SCO codes, the shortened form is used for the price lookup.
-        If EhCodSCO(CodigoCompleto) = True Then CodigoCompleto = ReduzCodSCO(codServ)
+        ' The adopted price stays that of the service whose composition is shown. For SCO codes,
+        ' the shortened form is used for the price lookup.
+        CodigoCompleto = Trim(FRMserv.TextBox14.Text)
+        If EhCodSCO(CodigoCompleto) = True Then CodigoCompleto = ReduzCodSCO(CodigoCompleto)
         Dim pusc As Single
         pusc = AchaPrixServ(CodigoCompleto)
         If TipoEle = "E" Or TipoEle = "F" Then EncheGridCompo(pusc)

@@ -104,12 +104,17 @@ Public Class CatalogoTests
         EscolheMes(f, "2013/03")
         f.TabControl1.SelectedIndex = 3
         Assert.Equal("12.001.0010-0", f.TextBox14.Text)
-        Assert.Equal("32.92", Trim(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value))
+        Assert.Equal("32.92", Adotado(f))
     End Sub
 
     ' The composed price that the composition grid shows.
     Private Function Composto(ByVal f As FRMserv) As String
         Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
+    End Function
+
+    ' The adopted price that the composition grid shows, to the cent.
+    Private Function Adotado(ByVal f As FRMserv) As String
+        Return Format(XVal(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value), "0.00")
     End Function
 
     <Fact>
@@ -153,6 +158,8 @@ Public Class CatalogoTests
         Assert.Equal(-1, Linha(f.DataGridView3, 0, "04010"))
         Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00210"))
         Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00610"))
+        ' The prices of the service shown stay: its inputs are scaled with the re-used row's loss.
+        Assert.Equal("27.13 27.13", Composto(f) & " " & Adotado(f))
         f.TabControl1.SelectedIndex = 0
         Clica(f, "Button25_Click")
         f.VScrollBar2.Value = 2
@@ -160,6 +167,7 @@ Public Class CatalogoTests
         Reduz(f, "RSE004010")
         Assert.Equal(-1, Linha(f.DataGridView3, 0, "RSE004010"))
         Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "MAT000210"))
+        Assert.Equal("26.40 26.40", Composto(f) & " " & Adotado(f))
     End Sub
 
     <Fact>
