@@ -258,7 +258,7 @@ Partial Module Module1
         ' the shortened form is used for the price lookup.
         CodigoCompleto = Trim(FRMserv.TextBox14.Text)
         If EhCodSCO(CodigoCompleto) = True Then CodigoCompleto = ReduzCodSCO(CodigoCompleto)
-        Dim pusc As Single
+        Dim pusc As String
         pusc = AchaPrixServ(CodigoCompleto)
         If TipoEle = "E" Or TipoEle = "F" Then EncheGridCompo(pusc)
         If TipoEle = "e" Then EncheGridCompo13a(pusc)

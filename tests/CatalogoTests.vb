@@ -112,9 +112,9 @@ Public Class CatalogoTests
         Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
     End Function
 
-    ' The adopted price that the composition grid shows, to the cent.
+    ' The adopted price that the composition grid shows.
     Private Function Adotado(ByVal f As FRMserv) As String
-        Return Format(XVal(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value), "0.00")
+        Return Trim(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value)
     End Function
 
     <Fact>
