@@ -175,13 +175,18 @@ Public Class OrcamentoTests
         Assert.True(f.Button7.Visible)
     End Sub
 
+    ' Budget line n: an item out of the catalogues with its price and quantity.
+    Private Sub LinhaExtra(ByVal n As Integer, ByVal preco As String, ByVal quant As String)
+        MatrizPlan(n) = Space(990)
+        Mid(MatrizPlan(n), 32, 900) = "item extra"
+        Mid(MatrizPlan(n), 942, 15) = preco
+        Mid(MatrizPlan(n), 957, 15) = quant
+    End Sub
+
     <Fact>
     Sub BDI_MudaOTotal()
         Dim f = Abre()
-        MatrizPlan(2) = Space(990)
-        Mid(MatrizPlan(2), 32, 900) = "item extra"
-        Mid(MatrizPlan(2), 942, 15) = "50"
-        Mid(MatrizPlan(2), 957, 15) = "2"
+        LinhaExtra(2, "50", "2")
         EncheGridPlan()
         Assert.Equal("100.00", f.TextBox18.Text)
         f.AlteraBDI("25")
@@ -261,13 +266,8 @@ Public Class OrcamentoTests
     <Fact>
     Sub TotalDaLinha_CortadoEmCentavosSemErroBinario()
         Dim f = Abre()
-        For Each l In {"2|26.40|3", "3|3.99|2.5"}
-            Dim c = l.Split("|"c)
-            MatrizPlan(c(0)) = Space(990)
-            Mid(MatrizPlan(c(0)), 32, 900) = "item extra"
-            Mid(MatrizPlan(c(0)), 942, 15) = c(1)
-            Mid(MatrizPlan(c(0)), 957, 15) = c(2)
-        Next
+        LinhaExtra(2, "26.40", "3")
+        LinhaExtra(3, "3.99", "2.5")
         EncheGridPlan()
         Assert.Equal("79.20 9.97", f.DataGridView4.Rows(0).Cells(6).Value & " " & f.DataGridView4.Rows(1).Cells(6).Value)
     End Sub
@@ -295,11 +295,9 @@ Public Class OrcamentoTests
 
     <Fact>
     Sub MudaMesComLinhaSco_Emop13aContinuaAberto()
-        Dim f = AbreComSelecao()
+        Dim f = AbreComOrcamento()
         Clica(f, "Button10_Click")
         EscolheMes(f, "2013/03")
-        Clica(f, "Button66_Click")
-        f.ListBox5.SelectedItem = "Inclui seleção (2 itens selecionados)"
         Responde(Sub() Clica(f, "Button67_Click"), "1111")
         Assert.Equal("11/11", f.TextBox17.Text)
         Assert.Equal("27.80", f.DataGridView4.Rows(1).Cells(4).Value)
