@@ -164,7 +164,16 @@ Partial Public Class FRMserv
             If EhCodEmop(Trim(Mid(MatrizPlan(I1), 17, 15))) Then
                 ' Emop
                 MesbaseE = I
-                Str = AchaPrixServ(Trim(Mid(MatrizPlan(I1), 17, 15)))
+                Tmp = Trim(Mid(MatrizPlan(I1), 17, 15))
+                ' A 13a code is looked up in the 13a service file of the month typed, opened here;
+                ' when that month's file is not in the folder, the code is not found.
+                If Len(Tmp) = 12 Then
+                    Str = AchaPrixServ(Tmp)
+                ElseIf Dir(Diretorio & "\emop13" & I & ".dcx") <> "" Then
+                    AbreArquivosEmop13a()
+                    Str = AchaPrixServ(Tmp)
+                Else : Str = "n/enc"
+                End If
                 ' A code that is not found keeps its old price and gets "*" at column 972, the
                 ' first column past TOT1.
                 If Not Str = "n/enc" Then

@@ -306,4 +306,29 @@ Public Class OrcamentoTests
         f.VScrollBar1.Value = 4
         Assert.Equal("12.005.0010-0", f.TextBox1.Text)
     End Sub
+
+    ' Issue 17: a 13a line is priced from the 13a file of the month typed, or marked when that month
+    ' has none.
+    <Fact>
+    Sub MudaMesComLinha13a_PrecoDoMesDigitadoOuMarcada()
+        Dim f = Abre()
+        Seleciona(f)
+        EscolheMes(f, "2013/03")
+        Seleciona(f)
+        Clica(f, "Button25_Click")
+        Seleciona(f)
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui seleção (3 itens selecionados)"
+        Clica(f, "Button10_Click")
+        EscolheMes(f, "2010/11")
+        Dim g = f.DataGridView4
+        Responde(Sub() Clica(f, "Button67_Click"), "1111")
+        Assert.Equal("12.001.005-0 313.73 12.001.0005-0 364.45 AL 05.05.0050 307.22",
+                     String.Join(" ", From r In {0, 1, 2} Select g.Rows(r).Cells(1).Value & " " & g.Rows(r).Cells(4).Value))
+        Assert.True(g.Rows(1).DefaultCellStyle.Font.Bold)
+        Responde(Sub() Clica(f, "Button67_Click"), "0313")
+        Assert.Equal("364.45", g.Rows(1).Cells(4).Value)
+        Assert.Null(g.Rows(1).DefaultCellStyle.Font)
+    End Sub
+
 End Class
