@@ -72,6 +72,11 @@ Partial Public Class FRMserv
 
             Exit Sub
         End If
+        ' The inputs are priced in the budget's own system, whatever page 1 shows: page 1 is
+        ' switched to it, as TipoElemEmop reads Sistema and EncheGridCompoABC the code shown.
+        If EmopOk = 1 Then TrocaSistema("E")
+        If Emop13aOk = 1 Then TrocaSistema("e")
+        If scoOk = 1 Then TrocaSistema("F")
 
         '-----------------------------------------------------------------------------------------------------
         'Look. A matriz itens contem itens de um único sistema (Emop, SCO, ou Sinapi). Podemos prosseguir

@@ -331,4 +331,18 @@ Public Class OrcamentoTests
         Assert.Null(g.Rows(1).DefaultCellStyle.Font)
     End Sub
 
+    ' Issue 18: the inputs of a budget are priced in its own system, not in the one page 1 shows.
+    <Fact>
+    Sub InsumosDoOrcamento_NoSistemaDoOrcamento()
+        Dim f = Abre()
+        Clica(f, "Button66_Click")
+        f.ListBox5.SelectedItem = "Inclui item 12.001.005-0"
+        Mid(MatrizPlan(2), 957, 15) = "2"
+        EncheGridPlan()
+        EscolheMes(f, "2013/03")
+        Responde(Sub() Clica(f, "Button64_Click"))
+        Dim g = f.DataGridView3
+        Assert.Equal("0.4200", g.Rows(Linha(g, 0, "00210")).Cells(3).Value)
+        Assert.Equal("600.47", g.Rows(Linha(g, 6, "COMPOSTO")).Cells(7).Value)
+    End Sub
 End Class
