@@ -54,6 +54,16 @@ Friend Module Apoio
         Return -1
     End Function
 
+    ' The composed price that the composition grid shows.
+    Function Composto(ByVal f As FRMserv) As String
+        Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
+    End Function
+
+    ' The adopted price that the composition grid shows.
+    Function Adotado(ByVal f As FRMserv) As String
+        Return Trim(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value)
+    End Function
+
     ' Runs acao while the message and input boxes it opens are answered as a user would: OK on a
     ' message box, the next text typed and OK on an input box.
     Sub Responde(ByVal acao As Action, ParamArray textos() As String)

@@ -107,16 +107,6 @@ Public Class CatalogoTests
         Assert.Equal("32.92", Adotado(f))
     End Sub
 
-    ' The composed price that the composition grid shows.
-    Private Function Composto(ByVal f As FRMserv) As String
-        Return f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "COMPOSTO")).Cells(7).Value
-    End Function
-
-    ' The adopted price that the composition grid shows.
-    Private Function Adotado(ByVal f As FRMserv) As String
-        Return Trim(f.DataGridView3.Rows(Linha(f.DataGridView3, 6, "ADOTADO")).Cells(7).Value)
-    End Function
-
     <Fact>
     Sub Composicao_Emop12aEmop13aESco()
         Dim f = Abre()

@@ -343,6 +343,6 @@ Public Class OrcamentoTests
         Responde(Sub() Clica(f, "Button64_Click"))
         Dim g = f.DataGridView3
         Assert.Equal("0.4200", g.Rows(Linha(g, 0, "00210")).Cells(3).Value)
-        Assert.Equal("600.47", g.Rows(Linha(g, 6, "COMPOSTO")).Cells(7).Value)
+        Assert.Equal("600.47", Composto(f))
     End Sub
 End Class
