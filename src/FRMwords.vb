@@ -48,10 +48,9 @@ Public Class FRMwords
                 FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(EmopSER)))
                 LinhaEncontrada = False
                 Igual2 = False
-                ' Last start position where the first word still fits, e.g. a 20-character
-                ' description and a 5-character word give J = 1 to 16; if the word is longer, the
-                ' loop does not run.
-                LimiteBusca3 = Len(Origem1) - Len(ProcurarPalavras1) + 1
+                ' Every start position is tried: the first word only matches where it still fits,
+                ' and the second word, shorter or not, may begin after the last such position.
+                LimiteBusca3 = Len(Origem1)
                 ' The second word is only tested once the first has been found, at the same or a
                 ' later position, so it must begin at or after where the first word begins.
                 For J = 1 To LimiteBusca3
@@ -110,7 +109,7 @@ Public Class FRMwords
                     FRMserv.ProgressBar1.Value = CInt(((KW * 100) / (LOF(1) / 350)))
                     LinhaEncontrada = False
                     Igual2 = False
-                    LimiteBusca3 = Len(Origem1) - Len(ProcurarPalavras1) + 1
+                    LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
                         RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then
@@ -155,7 +154,7 @@ Public Class FRMwords
                     FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(RioSer)))
                     LinhaEncontrada = False
                     Igual2 = False
-                    LimiteBusca3 = Len(Origem1) - Len(ProcurarPalavras1) + 1
+                    LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
                         RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then
@@ -197,7 +196,7 @@ Public Class FRMwords
                     FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(SnpServ)))
                     LinhaEncontrada = False
                     Igual2 = False
-                    LimiteBusca3 = Len(Origem1) - Len(ProcurarPalavras1) + 1
+                    LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
                         RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then

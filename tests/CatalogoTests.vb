@@ -174,6 +174,11 @@ Public Class CatalogoTests
         Clica(w, "Button1_Click")
         Assert.StartsWith("Não foi encontrada", w.TextBox3.Text)
         Assert.False(w.Button2.Enabled)
+        ' The second word, shorter than the first, closes the description.
+        w.TextBox1.Text = "emassamento"
+        w.TextBox2.Text = "pintura"
+        Clica(w, "Button1_Click")
+        Assert.Equal("17.020.010-0", f.TextBox1.Text)
     End Sub
 
     <Fact>
