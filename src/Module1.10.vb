@@ -123,6 +123,7 @@ Partial Module Module1
             Sistema = KSist
             FRMserv.VScrollBar2.Maximum = UBound(RioSer)
             FRMserv.VScrollBar1.Maximum = UBound(RioSer)
+            If RF > UBound(RioSer) Then RF = UBound(RioSer)
 
             EncheGridServ()
             ' VScrollBar Minimum is 1, and setting Value below Minimum or above Maximum throws.
@@ -165,19 +166,20 @@ Partial Module Module1
                 ' Lowercase "e" reads its record count from the length of file number 1, which
                 ' AbreArquivosEmop13a opens. The file must stay open for the LOF calls below.
                 AbreArquivosEmop13a()
-                FRMserv.VScrollBar2.Maximum = LOF(1) / 230
-                FRMserv.VScrollBar1.Maximum = LOF(1) / 230
+                FRMserv.VScrollBar2.Maximum = LOF(1) / 350
+                FRMserv.VScrollBar1.Maximum = LOF(1) / 350
             End If
 
-            If Sistema = "E" Then EncheGridServ()
-
-            If Sistema = "e" Then EncheGridServ()
-            GridElemE = False
             If RE <= 0 Then RE = 1
             If KSist = "e" Then
                 If RE > LOF(1) / 350 Then RE = LOF(1) / 350
             End If
             If KSist = "E" And RE > UBound(EmopSER) Then RE = UBound(EmopSER)
+
+            If Sistema = "E" Then EncheGridServ()
+
+            If Sistema = "e" Then EncheGridServ()
+            GridElemE = False
 
             FRMserv.VScrollBar2.Value = RE
             FRMserv.VScrollBar1.Value = RE
@@ -201,6 +203,7 @@ Partial Module Module1
         ElseIf KSist = "S" Then
             Sistema = KSist
             If RS <= 0 Then RS = 1
+            If RS > UBound(SnpServ) Then RS = UBound(SnpServ)
             FRMserv.VScrollBar2.Maximum = UBound(SnpServ)
             FRMserv.VScrollBar1.Maximum = UBound(SnpServ)
 

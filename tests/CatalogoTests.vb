@@ -43,6 +43,15 @@ Public Class CatalogoTests
         Assert.Equal("R$ 38.90", f.TextBox6.Text)
         Clica(f, "Button10_Click")
         Assert.Equal("sistema EMOP 12a", f.TextBox5.Text)
+        ' A place kept from a larger catalogue, as a session of another month leaves it, is the
+        ' catalogue's last service.
+        RE = 99 : RF = 99 : RS = 99
+        Clica(f, "Button11_Click")
+        Assert.Equal("00074012", f.TextBox1.Text)
+        Clica(f, "Button25_Click")
+        Assert.Equal("PT 10.05.0050", f.TextBox1.Text)
+        Clica(f, "Button10_Click")
+        Assert.Equal("17.020.010-0", f.TextBox1.Text)
     End Sub
 
     <Fact>
