@@ -335,7 +335,7 @@ Partial Module Module1
         If Trim(Mid(SnpInsu(1), 2, 15)) = c Then
             AchaElemSinapi = 1
             Exit Function
-        ElseIf Trim(Mid(SnpInsu(UBound(SnpInsu)), 2, 9)) = c Then
+        ElseIf Trim(Mid(SnpInsu(UBound(SnpInsu)), 2, 15)) = c Then
             AchaElemSinapi = UBound(SnpInsu)
             Exit Function
         End If

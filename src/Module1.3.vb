@@ -48,7 +48,7 @@ Partial Module Module1
       AchaPrixElemEmop = Trim$(Mid$(c1, 7, 22))
       FileClose(10)
     Else
-      FileGet(10, c1, ParadaAux, True)
+      FileGet(10, c1, NumReg, True)
       If Mid(c1, 2, 5) = c Then
        AchaPrixElemEmop = Trim$(Mid$(c1, 7, 22))
        FileClose(10)

@@ -140,6 +140,17 @@ Public Class CatalogoTests
         Assert.Equal("32.92", Composto(f))
     End Sub
 
+    ' An input in the last record of its table is found: a 12a element price, a SINAPI input.
+    <Fact>
+    Sub Insumo_AchadoNoUltimoRegistro()
+        Abre()
+        File.AppendAllText("EMEL1110.DCX", " 05000" & "12.34".PadRight(24))
+        Assert.Equal("12.34", AchaPrixElemEmop("05000"))
+        File.AppendAllText("SnpInsu0611.dcx", " 0009999900001".PadRight(400) & " 0009999900002".PadRight(400))
+        CarregaSinapi()
+        Assert.Equal(UBound(SnpInsu), AchaElemSinapi("0009999900002"))
+    End Sub
+
     ' Clicks the code cell of a re-used element in the composition grid.
     Private Sub Reduz(ByVal f As FRMserv, ByVal codigo As String)
         Dim r = Linha(f.DataGridView3, 0, codigo)
