@@ -171,6 +171,7 @@ Partial Public Class FRMserv
             ' record gets 5 and the first is flagged "*".
             qtd = Trim(Str(XVal(Mid(MatrizPreco(nItens), 17, 17)) + XVal(qtd)))
             If codigo1 = codigoAnterior Then
+                Mid$(MatrizPreco(nItens), 17, 17) = Space(17)
                 Mid$(MatrizPreco(nItens), 17, 17) = qtd
                 ' Only the last record of each run of equal codes keeps the summed quantity;
                 ' earlier ones are flagged.

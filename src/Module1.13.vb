@@ -238,9 +238,10 @@ Partial Module Module1
 
             ' This reads as (MatrizCompo(i) = sentinel) = False, so it is true only when a
             ' duplicate was found. The waste is cleared because it is now included in the
-            ' quantity.
+            ' quantity, and the quantity field is blanked first, as above.
             If MatrizCompo(i) = "ZZZZZZZZZZZZZZZZZZZZ" = False Then
                 consco = consco + pc
+                Mid$(MatrizCompo(j), 17, 17) = Space(17)
                 Mid$(MatrizCompo(j), 17, 17) = Trim(Str(consco))
                 Mid$(MatrizCompo(j), 34, 17) = Space(17)
             End If

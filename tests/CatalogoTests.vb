@@ -178,6 +178,15 @@ Public Class CatalogoTests
         Assert.Equal(-1, Linha(f.DataGridView3, 0, "RSE004010"))
         Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "MAT000210"))
         Assert.Equal("26.40 26.40", Composto(f) & " " & Adotado(f))
+        ' A merged quantity shorter than the text it replaces: the service's 0.868 h of servente
+        ' and the .132 h its re-used mortar brings make 1.
+        File.WriteAllText("emopcom.dcx", File.ReadAllText("emopcom.dcx").Replace("12.001.010-0004019100.8  ", "12.001.010-0004019100.868"))
+        CarregaCatalogosEmop()
+        f.TabControl1.SelectedIndex = 0
+        Clica(f, "Button10_Click")
+        f.TabControl1.SelectedIndex = 3
+        Reduz(f, "04010")
+        Assert.Equal("1.00000000", f.DataGridView3.Rows(Linha(f.DataGridView3, 0, "01910")).Cells(4).Value)
     End Sub
 
     <Fact>

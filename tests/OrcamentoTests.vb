@@ -344,5 +344,14 @@ Public Class OrcamentoTests
         Dim g = f.DataGridView3
         Assert.Equal("0.4200", g.Rows(Linha(g, 0, "00210")).Cells(3).Value)
         Assert.Equal("600.47", Composto(f))
+        ' One input's quantities from two lines add up to a shorter text: 4.4 h of servente with
+        ' 12.001.010-0 x 5.5 and 5.6 h with 12.001.020-0 x 8.
+        ReDim Preserve MatrizPlan(3)
+        MatrizPlan(3) = MatrizPlan(2)
+        Mid(MatrizPlan(2), 17, 15) = "12.001.010-0" : Mid(MatrizPlan(2), 957, 15) = "5.5"
+        Mid(MatrizPlan(3), 17, 15) = "12.001.020-0" : Mid(MatrizPlan(3), 957, 15) = "8"
+        EncheGridPlan()
+        Responde(Sub() Clica(f, "Button64_Click"))
+        Assert.Equal("10.00000000", g.Rows(Linha(g, 0, "01910")).Cells(4).Value)
     End Sub
 End Class
