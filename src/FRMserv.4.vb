@@ -441,6 +441,8 @@ Partial Public Class FRMserv
             If CurvaABC Then                  ' é sequencia de insumos em ordem de grandeza. Não há grid a encher
                 Exit Sub
             End If
+            ' A service's own composition holds none of the budget's not-reduced items.
+            ReDim MatrizNaoReduzidos(1, 8)
             TextBox14.Text = TextBox1.Text
             TextBox15.Text = TextBox3.Text
             TextBox16.Text = TextBox4.Text

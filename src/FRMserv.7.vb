@@ -144,7 +144,9 @@ Partial Public Class FRMserv
     Private Sub CompoParaExcel(ByVal cod As String)
         ' The catalog is chosen by code shape. A 12-character code selects "E". A 13-character
         ' code with "-" at position 12 selects "e", and any other 13-character code selects
-        ' "F". The system is switched first: TipoElemEmop reads it to tell re-used elements.
+        ' "F". The system is switched first: TipoElemEmop reads it to tell re-used elements. The
+        ' budget's not-reduced items are no part of the composition.
+        ReDim MatrizNaoReduzidos(1, 8)
         If Len(cod) = 12 Then Call TrocaSistema("E") : RE = AchaRe(cod) : Call EncheQuadroEmop(RE)
         If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) = "-" Then Call TrocaSistema("e") : RE = AchaRe(cod) : Call EncheQuadroEmop13(RE)
         If Len(cod) = 13 And Microsoft.VisualBasic.Mid(cod, 12, 1) <> "-" Then Call TrocaSistema("F") : RF = AchaRF(cod) : Call EncheQuadroSCO(RF)

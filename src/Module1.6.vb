@@ -130,7 +130,7 @@ Partial Module Module1
                     xlApp.Range("B" & linha).Select()
                     ' Keeps the first letter and lowercases the rest, so "AREIA LAVADA" becomes
                     ' "Areia lavada".
-                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Right(des, Len(des) - 1))
+                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Mid(des, 2))
                     If Custo = "E" Then
                         des = Trim(Mid(EmopEle(firstref), 47, 5))
                     End If
@@ -205,7 +205,7 @@ Partial Module Module1
                         des = Trim(Mid(RioEle(firstref), 11, 100))
                     End If
                     xlApp.Range("B" & linha).Select()
-                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Right(des, Len(des) - 1))
+                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Mid(des, 2))
                     If Custo = "E" Then
                         des = Trim(Mid(EmopEle(firstref), 47, 5))
                     End If
@@ -271,7 +271,7 @@ Partial Module Module1
                         des = Trim(Mid(RioEle(firstref), 11, 100))
                     End If
                     xlApp.Range("B" & linha).Select()
-                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Right(des, Len(des) - 1))
+                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Mid(des, 2))
                     If Custo = "E" Then
                         des = Trim(Mid(EmopEle(firstref), 47, 5))
                     End If
@@ -337,7 +337,7 @@ Partial Module Module1
                         des = Trim(Mid(RioEle(firstref), 11, 100))
                     End If
                     xlApp.Range("B" & linha).Select()
-                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Right(des, Len(des) - 1))
+                    xlApp.ActiveCell.Value = Left(des, 1) & LCase(Mid(des, 2))
                     If Custo = "E" Then
                         des = Trim(Mid(EmopEle(firstref), 47, 5))
                     End If

@@ -126,7 +126,7 @@ Partial Module Module1
                 TRC = Space(310)
                 FileGet(3, TRC, RE, True)
                 descricao = Trim(Mid(TRC, 25, 250))
-                Matriz(Recno, 2) = Left(descricao, 1) & LCase(Right(descricao, Len(descricao) - 1))
+                Matriz(Recno, 2) = Left(descricao, 1) & LCase(Mid(descricao, 2))
                 descricao = Trim(Mid(TRC, 290, 10))
                 Matriz(Recno, 3) = descricao
                 descricao = Trim(Mid(TRC, 275, 15))
@@ -158,7 +158,7 @@ Partial Module Module1
                 TRC = Space(310)
                 FileGet(3, TRC, RE, True)
                 descricao = Trim(Mid(TRC, 25, 250))
-                Matriz(Recno, 2) = Left(descricao, 1) & LCase(Right(descricao, Len(descricao) - 1))
+                Matriz(Recno, 2) = Left(descricao, 1) & LCase(Mid(descricao, 2))
                 descricao = Trim(Mid(TRC, 290, 10))
                 Matriz(Recno, 3) = descricao
                 descricao = Trim(Mid(TRC, 275, 15))

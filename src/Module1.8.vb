@@ -73,7 +73,7 @@ Partial Module Module1
 
                 ' Keeps the first letter and lowercases the rest, so "AREIA FINA" becomes "Areia
                 ' fina".
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Right(debute, Len(debute) - 1))
+                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
 
                 If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
                 If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
@@ -131,7 +131,7 @@ Partial Module Module1
                     debute = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Right(debute, Len(debute) - 1))
+                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
 
                 If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
                 If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
@@ -186,7 +186,7 @@ Partial Module Module1
                     debute = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Right(debute, Len(debute) - 1))
+                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
 
                 If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
                 If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
@@ -240,7 +240,7 @@ Partial Module Module1
                     debute = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Right(debute, Len(debute) - 1))
+                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
 
                 If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
                 If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))

@@ -186,7 +186,7 @@ Partial Module Module1
                         ' values of the last match.
                         If Trim(Mid(MatrizPlan(Nplan), 17, 15)) = Trim(Mid(MatrizCompo(Tmp), 2, 15)) Then
                             axèx = Trim(Mid(MatrizPlan(Nplan), 32, 900))
-                            XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
+                            XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Mid(axèx, 2)))
                             axèx = Trim(Mid(MatrizPlan(Nplan), 932, 10))
                             XMatrizOrc(Xc, 3) = axèx
                             XprcEle = XVal(Trim(Mid(MatrizPlan(Nplan), 942, 15)))

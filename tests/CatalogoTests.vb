@@ -119,11 +119,17 @@ Public Class CatalogoTests
     <Fact>
     Sub Composicao_Emop12aEmop13aESco()
         Dim f = Abre()
+        ' Labour and re-used inputs whose description is blank in the catalogue are listed all the
+        ' same.
+        File.WriteAllText("emopele.dcx", File.ReadAllText("emopele.dcx").Replace("SERVENTE", Space(8)))
+        File.WriteAllText("Emel130313.dcx", File.ReadAllText("Emel130313.dcx").Replace("SERVENTE", Space(8)).Replace("ARGAMASSA DE CIMENTO E AREIA 1:4", Space(32)))
+        CarregaCatalogosEmop()
         f.VScrollBar2.Value = 2
         f.TabControl1.SelectedIndex = 3
         Assert.Equal("12.001.010-0", f.TextBox14.Text)
         Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "00113") + Linha(f.DataGridView3, 0, "00610"))
         Assert.True(Linha(f.DataGridView3, 0, "04010") > Linha(f.DataGridView3, 1, "4 - RE-UTILIZADAS"))
+        Assert.Equal("", f.DataGridView3.Rows(Linha(f.DataGridView3, 0, "01910")).Cells(1).Value)
         Assert.Equal("27.13", Composto(f))
         f.TabControl1.SelectedIndex = 0
         Clica(f, "Button25_Click")
@@ -136,7 +142,8 @@ Public Class CatalogoTests
         EscolheMes(f, "2013/03")
         f.TabControl1.SelectedIndex = 3
         Assert.Equal("12.001.0010-0", f.TextBox14.Text)
-        Assert.NotEqual(-1, Linha(f.DataGridView3, 0, "04010"))
+        Assert.Equal("", f.DataGridView3.Rows(Linha(f.DataGridView3, 0, "04010")).Cells(1).Value)
+        Assert.Equal("", f.DataGridView3.Rows(Linha(f.DataGridView3, 0, "01910")).Cells(1).Value)
         Assert.Equal("32.92", Composto(f))
     End Sub
 

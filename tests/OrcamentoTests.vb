@@ -345,13 +345,25 @@ Public Class OrcamentoTests
         Assert.Equal("0.4200", g.Rows(Linha(g, 0, "00210")).Cells(3).Value)
         Assert.Equal("600.47", Composto(f))
         ' One input's quantities from two lines add up to a shorter text: 4.4 h of servente with
-        ' 12.001.010-0 x 5.5 and 5.6 h with 12.001.020-0 x 8.
-        ReDim Preserve MatrizPlan(3)
+        ' 12.001.010-0 x 5.5 and 5.6 h with 12.001.020-0 x 8. A line out of the catalogues with
+        ' no description is listed as it is.
+        ReDim Preserve MatrizPlan(4)
         MatrizPlan(3) = MatrizPlan(2)
         Mid(MatrizPlan(2), 17, 15) = "12.001.010-0" : Mid(MatrizPlan(2), 957, 15) = "5.5"
         Mid(MatrizPlan(3), 17, 15) = "12.001.020-0" : Mid(MatrizPlan(3), 957, 15) = "8"
+        MatrizPlan(4) = Space(990)
+        Mid(MatrizPlan(4), 17, 15) = "X1" : Mid(MatrizPlan(4), 942, 15) = "10" : Mid(MatrizPlan(4), 957, 15) = "2"
         EncheGridPlan()
         Responde(Sub() Clica(f, "Button64_Click"))
         Assert.Equal("10.00000000", g.Rows(Linha(g, 0, "01910")).Cells(4).Value)
+        Assert.Equal("20.0000", g.Rows(Linha(g, 0, "X1")).Cells(7).Value)
+        ' A service's own composition, in the sheet or on the page, leaves that line out.
+        Seleciona(f)
+        Clica(f, "Button52_Click")
+        Assert.DoesNotContain(Pasta(1), Function(l) l.StartsWith("X1"))
+        Responde(Sub() Clica(f, "Button64_Click"))
+        f.TabControl1.SelectedIndex = 0
+        f.TabControl1.SelectedIndex = 3
+        Assert.Equal(-1, Linha(g, 0, "X1"))
     End Sub
 End Class
