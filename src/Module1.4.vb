@@ -160,7 +160,7 @@ Partial Module Module1
         Mid(MatrizPlan(1), 981, 6) = FRMserv.Label4.Text
         ' Characters 1-2 and 4-5 of TextBox17 are joined into a 4-character value, skipping the
         ' separator.
-        vetinter = Mid(FRMserv.TextBox17.Text, 1, 2) & Mid(FRMserv.TextBox17.Text, 4, 2)
+        vetinter = FRMserv.TextBox17.Text
         vetinter = Mid(vetinter, 1, 2) & Mid(vetinter, 4, 2)
         Mid(MatrizPlan(1), 987, 4) = vetinter
         vetinter = ""

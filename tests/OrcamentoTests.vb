@@ -192,6 +192,10 @@ Public Class OrcamentoTests
         f.AlteraBDI("25")
         Assert.Equal("125.00", f.TextBox20.Text)
         Assert.Equal("25", Trim(Mid(MatrizPlan(1), 981, 6)))
+        ' The plan rebuilt from the grid keeps the month typed as mm/aa.
+        f.TextBox17.Text = "03/12"
+        EncheMatrizPlan()
+        Assert.Equal("0312", Mid(MatrizPlan(1), 987, 4))
     End Sub
 
     <Fact>
