@@ -12,8 +12,9 @@ Partial Module Module1
         Dim Recno As Integer
         Dim inbrancos As Boolean
         ' Rows and columns are used from 1, so row 0 and column 0 stay empty; the row capacity
-        ' follows the size of MatrizCompo.
-        Dim Matriz(UBound(MatrizCompo), 8) As String
+        ' follows the size of MatrizCompo and MatrizNaoReduzidos, with 18 rows for the section
+        ' titles, the blank rows and the two prices.
+        Dim Matriz(UBound(MatrizCompo) + UBound(MatrizNaoReduzidos) + 18, 8) As String
         Dim PrecoUnitario As Single
         Dim Produtividade As Single, total As Single
         Dim desoneracao As String

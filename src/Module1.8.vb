@@ -14,8 +14,10 @@ Partial Module Module1
 
 
         ' Rows start at 1, so row 0 is never shown. The eight columns are: code, description,
-        ' unit, unit price, quantity, loss %, quantity with loss, and subtotal.
-        Dim MatrizMone(UBound(MatrizCompo), 8) As String
+        ' unit, unit price, quantity, loss %, quantity with loss, and subtotal. Besides the rows of
+        ' MatrizCompo and MatrizNaoReduzidos, 24 rows hold the section titles, the blank rows, the
+        ' tax, the two prices and the note.
+        Dim MatrizMone(UBound(MatrizCompo) + UBound(MatrizNaoReduzidos) + 24, 8) As String
         Dim prix As Single
         Dim cum As Single
         Dim tot As Single

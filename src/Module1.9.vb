@@ -17,7 +17,9 @@ Partial Module Module1
         Dim Xprof As String, Xutil As String, Xtp As String, Xunit As String, XlarguraEle As String
         Dim XprcEle As Single, XcoefEle As Single, Xind As Single, Xp As Single, XpComp As Single
         Dim Tmp As Integer, Tmp1 As Integer, Nplan As Integer, Xc As Integer, cont As Integer
-        Dim XMatrizOrc(UBound(MatrizCompo), 8) As String
+        ' Besides the rows of MatrizCompo, 22 rows hold the section titles, the blank rows, the tax,
+        ' the price and the note.
+        Dim XMatrizOrc(UBound(MatrizCompo) + 22, 8) As String
         Dim STam As Single
 
         Dim fs As Object

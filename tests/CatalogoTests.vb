@@ -147,6 +147,26 @@ Public Class CatalogoTests
         Assert.Equal("32.92", Composto(f))
     End Sub
 
+    ' A composition that fills MatrizCompo, with a not-reduced item besides, is shown whole: as the
+    ' inputs of a budget, in 12a and in 13a.
+    <Fact>
+    Sub ComposicaoCheia_MostradaInteira()
+        Dim f = Abre()
+        For i = 1 To UBound(MatrizCompo)
+            MatrizCompo(i) = "M00210          1"
+        Next
+        EncheGridCompoABC()
+        Assert.Equal("420.00", Composto(f))
+        ReDim MatrizNaoReduzidos(2, 8)
+        MatrizNaoReduzidos(1, 1) = "X1" : MatrizNaoReduzidos(1, 8) = "5"
+        EncheGridCompo("")
+        Assert.Equal("425.00", Composto(f))
+        EscolheMes(f, "2013/03")
+        EncheGridCompo13a("")
+        Assert.Equal("515.00", Composto(f))
+        ReDim MatrizNaoReduzidos(1, 8)
+    End Sub
+
     ' An input in the last record of its table is found: a 12a element price, a SINAPI input.
     <Fact>
     Sub Insumo_AchadoNoUltimoRegistro()
