@@ -448,15 +448,16 @@ Partial Public Class FRMserv
             End If
 
             If Sistema = "F" Then
-                MesbaseF = strt
-                ' Years below 06 or above 95 are rejected before CarregaSCO reloads the tables.
-                If XVal(Mid(MesbaseF, 3, 2)) < 6 Or XVal(Mid(MesbaseF, 3, 2)) > 95 Then
+                ' Years below 06 or above 95 are rejected before MesbaseF changes and CarregaSCO
+                ' reloads the tables.
+                If XVal(Mid(strt, 3, 2)) < 6 Or XVal(Mid(strt, 3, 2)) > 95 Then
                     strt = "Esta versão do Obrelix não aceita preços de mês base anterior a dez/2006"
                     MsgBox(strt, MsgBoxStyle.Critical, "muda mês base")
                     ListBox1.Visible = False
                     ListBox3.Visible = False
                     Exit Sub
                 End If
+                MesbaseF = strt
 
                 ' The catalog for the new month is loaded before the current code is looked up in
                 ' it.

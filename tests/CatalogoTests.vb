@@ -66,6 +66,12 @@ Public Class CatalogoTests
         EscolheMes(f, "2011/11")
         Assert.Equal("AL 05.05.0100", f.TextBox1.Text)
         Assert.Equal("R$ 27.80", f.TextBox6.Text)
+        ' A SCO month before 2006 is refused, and the month in use stays.
+        For Each a In Directory.GetFiles(".", "rio*1110*")
+            File.Copy(a, a.Replace("1110", "0505"))
+        Next
+        Responde(Sub() EscolheMes(f, "2005/05"))
+        Assert.Equal("1111", MesbaseF)
         Clica(f, "Button11_Click")
         EscolheMes(f, "2011/07")
         Assert.Equal("R$ 40.26", f.TextBox6.Text)
