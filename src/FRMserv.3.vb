@@ -22,8 +22,10 @@ Partial Public Class FRMserv
             If resp = "" Then
                 Exit Sub
             End If
-            If Sistema = "E" And Len(resp) = 5 Then resp = resp + "999-0"
-            If Sistema = "e" And Len(resp) = 5 Then resp = resp + "9999-0"
+            ' Five digits are a group, whose index row ends in 999-0 (9999-0 in 13a): the digits are
+            ' completed to the bare code that is masked below.
+            If Sistema = "E" And Len(resp) = 5 Then resp = resp + "9990"
+            If Sistema = "e" And Len(resp) = 5 Then resp = resp + "99990"
 
             ' Nine bare digits get the 12th edition mask, for example "040050010" becomes
             ' "04.005.001-0", which is 12 characters.

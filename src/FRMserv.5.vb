@@ -15,8 +15,8 @@ Partial Public Class FRMserv
             c = InputBox(d, "busca por código")
             c = Trim(c)
             If c = "" Then Exit Sub
-            If Sistema = "E" And Len(c) = 5 Then c = c + "999-0"
-            If Sistema = "e" And Len(c) = 5 Then c = c + "9999-0"
+            If Sistema = "E" And Len(c) = 5 Then c = c + "9990"
+            If Sistema = "e" And Len(c) = 5 Then c = c + "99990"
             ' A 9-digit code typed without separators is formatted, e.g. "123456789" becomes
             ' "12.345.678-9" (12 characters).
             If Sistema = "E" And Len(c) = 9 Then c = Mid(c, 1, 2) & "." & Mid(c, 3, 3) & "." & Mid(c, 6, 3) & "-" & Mid(c, 9, 1)
@@ -80,7 +80,7 @@ Partial Public Class FRMserv
             If i < 0 Then
                 d = "Codigo " & c & " não encontrado"
                 MsgBox(d, MsgBoxStyle.Exclamation)
-                RF = -1 * i
+                RS = -1 * i
                 EncheGridServ()
                 Exit Sub
             End If

@@ -222,6 +222,18 @@ Public Class CatalogoTests
         Assert.Equal("1.00000000", f.DataGridView3.Rows(Linha(f.DataGridView3, 0, "01910")).Cells(4).Value)
     End Sub
 
+    ' "busca código": a whole code, or a group's five digits for the group's index row.
+    <Fact>
+    Sub BuscaPorCodigo_CodigoOuGrupo()
+        Dim f = Abre()
+        Responde(Sub() Clica(f, "Button21_Click"), "12.001.020-0")
+        Assert.Equal("12.001.020-0", f.TextBox1.Text)
+        File.WriteAllText("emopser.dcx", File.ReadAllText("emopser.dcx").Insert(3 * 230, " 12.001999-0" & "INDICE DO GRUPO".PadRight(200) & "UN".PadRight(18)))
+        CarregaCatalogosEmop()
+        Responde(Sub() Clica(f, "Button21_Click"), "12001")
+        Assert.Equal("12.001.999-0", f.TextBox1.Text)
+    End Sub
+
     <Fact>
     Sub BuscaPorPalavras_AchaUmAUmOsServicosComAsDuas()
         Dim f = Abre()
