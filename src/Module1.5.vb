@@ -82,7 +82,7 @@ Partial Module Module1
             Mid(MatrizCompo(contq), 1, 1) = TipoElemF
             Mid(MatrizCompo(contq), 2, 15) = TipoComp
             Mid(MatrizCompo(contq), 17, 17) = Soma
-            Mid(MatrizCompo(contq), 34, 17) = (TipoElemF = ELE)
+            Mid(MatrizCompo(contq), 34, 17) = ELE
             i = i + 1
             If i > UBound(RioCom) Then Exit Do
         Loop

@@ -14,13 +14,15 @@ Partial Module Module1
         Dim cod As String
         Dim des As String
         Dim unid As String
-        Dim linha As Long
+        Dim linha As Long = 1
         Dim formula As String
         Dim Custo As String
 
         Dim xlApp As Excel.Application
         Dim xlWbk As Excel.Workbook
         Dim acrest As Single, qCorr As Single, prfinal As Single, qtdelem As Single, prUnit As Single, total As Single, relat As Single
+        xlApp = CreateObject("Excel.Application")
+        xlWbk = xlApp.Workbooks.Add()
 
 
         ' MatrizSel is read from index 1, and the first blank entry ends the list, so later codes
@@ -390,7 +392,8 @@ Partial Module Module1
             relat = Int(relat * 100) / 100
             xlApp.Range("H" & linha).Select()
             ' Sums column H from the first item down to the row above the total; the heading and
-            ' blank rows in between have no H value.
+            ' blank rows in between have no H value. With no item, the row above alone is summed.
+            If linhaIni = 0 Then linhaIni = linha - 1
             formula = "=SOMA(H" & Trim(Str(linhaIni)) & ":H" & Trim(Str(linha - 1)) & ")"
             xlApp.ActiveCell.Value = formula
             xlApp.ActiveCell.Font.Bold = True
