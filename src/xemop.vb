@@ -134,7 +134,7 @@ Public Class Xemop
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-
+        If Dir(ArqX) = "" Then Exit Sub
         RX = RX + 1
 
         ' The last record number is the file length divided by 300, so a 900-byte file holds 3
@@ -144,8 +144,8 @@ Public Class Xemop
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' The next save writes to record RX+1.
-        RX = RX + 1
+        ' The next save writes a new record after the last one of the file.
+        If Dir(ArqX) <> "" Then RX = FileLen(ArqX) / 300 + 1
         ItemNovo()
 
     End Sub

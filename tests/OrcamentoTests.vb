@@ -205,6 +205,7 @@ Public Class OrcamentoTests
         Dim x As Xemop = Tormeno.My.MyProject.Forms.Xemop
         Assert.True(x.Visible)
         Assert.Equal(8, Len(x.TextBox5.Text))
+        Clica(x, "Button8_Click")
         ' Items saved with "novo" between them follow one another, although the form is activated
         ' again after each save's message; the first one keeps the date the form starts with.
         Dim codigos = {"12.001.015-5", "12.001.016-6", "12.001.017-7"}
@@ -222,6 +223,12 @@ Public Class OrcamentoTests
             Clica(x, passo.Split(" ")(0))
             Assert.Equal(codigos(passo.Split(" ")(1)), x.TextBox1.Text)
         Next
+        ' "novo" from the first item adds one after the last.
+        Clica(x, "Button7_Click") : Clica(x, "Button7_Click") : Clica(x, "Button3_Click")
+        x.TextBox1.Text = "12.001.018-8" : x.TextBox2.Text = "ALVENARIA" : x.TextBox3.Text = "M3" : x.TextBox4.Text = "80.00"
+        x.Grava()
+        Assert.Equal(1200, New FileInfo("Xemop.dcx").Length)
+        Assert.Contains("12.001.016-6", File.ReadAllText("Xemop.dcx"))
         ' The items join the EMOP 12a catalogue when it is loaded again.
         CarregaCatalogosEmop()
         For Each c In codigos
