@@ -154,7 +154,6 @@ Partial Public Class FRMserv
             ListBox2.Items.Add("PT pinturas")
             ListBox2.Items.Add("RV revestimentos")
             ListBox2.Items.Add("SC servições complementares")
-            ListBox2.Items.Add("SC servições complementares")
             ListBox2.Items.Add("SE serviços de escritorio, laboratorio e campo")
             ListBox2.Items.Add("TC transportes, carga e descarga")
 

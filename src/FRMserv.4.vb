@@ -387,7 +387,7 @@ Partial Public Class FRMserv
         If Sistema = "S" Then
             MesbaseS = ms
             Call CarregaSinapi()
-            TextBox9.Text = "preços "
+            TextBox9.Text = "preços " & ms
             RS = AchaRS(TextBox1.Text)
             EncheQuadroSNP(RS)
             GridElemS = False

@@ -111,7 +111,7 @@ Partial Module Module1
         Next Tmp
         ' apresentação MãodeObra
         Xc = Xc + 2
-        XMatrizOrc(Xc, 2) = "2 - MÃO DE OBRA"
+        XMatrizOrc(Xc, 2) = "3 - MÃO DE OBRA"
         Xc = Xc + 1
         For Tmp = 1 To UBound(MatrizCompo)
             If MatrizCompo(Tmp) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
@@ -141,7 +141,7 @@ Partial Module Module1
         Next Tmp
         ' apresentação reutilizadas
         Xc = Xc + 2
-        XMatrizOrc(Xc, 2) = "3 - RE-UTILIZADAS"
+        XMatrizOrc(Xc, 2) = "4 - RE-UTILIZADAS"
         Xc = Xc + 1
         For Tmp = 1 To UBound(MatrizCompo)
             If MatrizCompo(Tmp) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
