@@ -1,7 +1,4 @@
-Imports Excel = Microsoft.Office.Interop.Excel
-
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox3 As System.Windows.Forms.TextBox

@@ -1,5 +1,4 @@
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents ListBox4 As System.Windows.Forms.ListBox
 

@@ -1,6 +1,4 @@
-Imports Microsoft.Office.Interop
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox

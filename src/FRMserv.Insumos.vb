@@ -1,7 +1,6 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Excel application and its first worksheet, set only while Button48_Click exports and cleared

@@ -1,7 +1,4 @@
-Imports Microsoft.Office.Interop
-
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents unidade As DataGridViewTextBoxColumn
 

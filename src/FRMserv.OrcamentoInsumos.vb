@@ -1,5 +1,4 @@
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Private Sub Button64_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button64.Click
         Dim linha As Integer

@@ -1,5 +1,4 @@
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
 

@@ -1,5 +1,4 @@
 Partial Public Class FRMserv
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Controls are declared WithEvents so that Handles clauses can attach event handlers to them

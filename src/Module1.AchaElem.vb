@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports Microsoft.Office.Interop
 Partial Module Module1
 	''' <summary>
 	''' Returns the 1-based index of code c in EmopSER (12 chars) or the record number in file 1 (13

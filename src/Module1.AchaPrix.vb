@@ -1,7 +1,3 @@
-Imports System.Runtime.InteropServices.Marshal
-Imports excel = Microsoft.Office.Interop.Excel
-Imports System.Reflection
-
 Partial Module Module1
 
     Private b As String

@@ -1,10 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
-Imports Excel = Microsoft.Office.Interop.Excel
-Imports System.Reflection
-
 Partial Module Module1
     Private d As String
 

@@ -1,7 +1,3 @@
-Imports Microsoft.Office.Interop
-Imports System.Math
-
-
 Partial Module Module1
 
 

@@ -1,6 +1,3 @@
-Imports excel = Microsoft.Office.Interop.Excel
-
-
 Partial Module Module1
 #Region "variaveidsglobais"
 

@@ -1,4 +1,3 @@
-Imports Excel = Microsoft.Office.Interop.Excel
 Partial Module Module1
 
 

@@ -1,9 +1,4 @@
 Option Explicit On
-Imports Microsoft.VisualBasic.FileIO
-Imports Microsoft.VisualBasic
-Imports System.Convert
-Imports System
-Imports VB = Microsoft.VisualBasic
 Partial Module Module1
     Public Demo As Boolean
     Const MAX_PATH As Integer = 260
