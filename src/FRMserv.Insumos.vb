@@ -89,15 +89,15 @@ Partial Public Class FRMserv
         Dim total4 As Integer
         msg = "Entre com a 1a. palavra"
         prc = UCase(InputBox(msg, "palavras-chave", " "))
-        prc = Configura(prc)
+        prc = TiraAcentos(prc)
         msg = "Entre com a 2a. palavra"
         prc2 = UCase(InputBox(msg, "palavras-chave", " "))
-        prc2 = Configura(prc2)
+        prc2 = TiraAcentos(prc2)
 
         If Sistema = "E" Then
             For i = 1 To UBound(EmopEle)
                 ' In EMOP entries the description is characters 7 to 46.
-                msg = Configura(Trim(Mid(EmopEle(i), 7, 40)))
+                msg = TiraAcentos(Trim(Mid(EmopEle(i), 7, 40)))
                 a = False
                 b = False
                 For k = 1 To Len(msg)
@@ -130,7 +130,7 @@ Partial Public Class FRMserv
                 reg256 = Space(310)
                 FileGet(3, reg256, i, True)
                 ' The description is characters 25 to 274 of the record.
-                msg = Configura(Trim(Mid(reg256, 25, 250)))
+                msg = TiraAcentos(Trim(Mid(reg256, 25, 250)))
                 a = False
                 b = False
                 For k = 1 To Len(msg)
@@ -150,7 +150,7 @@ Partial Public Class FRMserv
         If Sistema = "F" Then
             For i = 1 To UBound(RioEle)
                 ' In SCO entries the description is characters 11 to 110.
-                msg = Configura(Trim(Mid(RioEle(i), 11, 100)))
+                msg = TiraAcentos(Trim(Mid(RioEle(i), 11, 100)))
                 a = False
                 b = False
                 For k = 1 To Len(msg)
@@ -170,7 +170,7 @@ Partial Public Class FRMserv
         If Sistema = "S" Then
             For i = 1 To UBound(SnpInsu)
                 ' In SINAPI entries the description is characters 17 to 316.
-                msg = Configura(Trim(Mid(SnpInsu(i), 17, 300)))
+                msg = TiraAcentos(Trim(Mid(SnpInsu(i), 17, 300)))
                 a = False
                 b = False
                 For k = 1 To Len(msg)

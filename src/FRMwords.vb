@@ -30,8 +30,8 @@ Public Class FRMwords
         ' Select stays disabled until this search finds a match.
         Button2.Enabled = False
         LinhaEncontrada = False
-        ProcurarPalavras1 = Configura(TextBox1.Text)
-        ProcurarPalavras2 = Configura(TextBox2.Text)
+        ProcurarPalavras1 = TiraAcentos(TextBox1.Text)
+        ProcurarPalavras2 = TiraAcentos(TextBox2.Text)
         '
         ' vamos verificar em que nivel estamos
         '
@@ -54,14 +54,14 @@ Public Class FRMwords
                 ' The second word is only tested once the first has been found, at the same or a
                 ' later position, so it must begin at or after where the first word begins.
                 For J = 1 To LimiteBusca3
-                    ' Slices pass through Configura like the keywords, so both sides are compared
+                    ' Slices pass through TiraAcentos like the keywords, so both sides are compared
                     ' in the same form.
-                    RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
+                    RecebeLetras = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras1)))
                     If RecebeLetras = ProcurarPalavras1 Then
                         LinhaEncontrada = True
                     End If
                     If LinhaEncontrada Then
-                        Letras2 = Configura(Mid(Origem1, J, Len(ProcurarPalavras2)))
+                        Letras2 = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras2)))
                         If Letras2 = ProcurarPalavras2 Then
                             Igual2 = True
                         End If
@@ -111,12 +111,12 @@ Public Class FRMwords
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
-                        RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
+                        RecebeLetras = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then
                             LinhaEncontrada = True
                         End If
                         If LinhaEncontrada Then
-                            Letras2 = Configura(Mid(Origem1, J, Len(ProcurarPalavras2)))
+                            Letras2 = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras2)))
                             If Letras2 = ProcurarPalavras2 Then
                                 Igual2 = True
                             End If
@@ -156,12 +156,12 @@ Public Class FRMwords
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
-                        RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
+                        RecebeLetras = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then
                             LinhaEncontrada = True
                         End If
                         If LinhaEncontrada Then
-                            Letras2 = Configura(Mid(Origem1, J, Len(ProcurarPalavras2)))
+                            Letras2 = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras2)))
                             If Letras2 = ProcurarPalavras2 Then
                                 Igual2 = True
                             End If
@@ -198,12 +198,12 @@ Public Class FRMwords
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)
                     For J = 1 To LimiteBusca3
-                        RecebeLetras = Configura(Mid(Origem1, J, Len(ProcurarPalavras1)))
+                        RecebeLetras = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras1)))
                         If RecebeLetras = ProcurarPalavras1 Then
                             LinhaEncontrada = True
                         End If
                         If LinhaEncontrada Then
-                            Letras2 = Configura(Mid(Origem1, J, Len(ProcurarPalavras2)))
+                            Letras2 = TiraAcentos(Mid(Origem1, J, Len(ProcurarPalavras2)))
                             If Letras2 = ProcurarPalavras2 Then
                                 Igual2 = True
                             End If

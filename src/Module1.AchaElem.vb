@@ -366,7 +366,7 @@ Partial Module Module1
 	''' <summary>
 	''' Returns the text in upper case with the listed accents removed. Empty input returns Nothing.
 	''' </summary>
-	Public Function Configura(ByVal a) As String
+	Public Function TiraAcentos(ByVal a) As String
 		' Converte acentos para letras sem acento
 		Dim b As String
 		' Upper-casing first means only capital accented letters need mapping. Others, such as À
@@ -385,7 +385,7 @@ Partial Module Module1
 			If b = "Õ" Then b = "O"
 			If b = "Ú" Then b = "U"
 			If b = "Ç" Then b = "C"
-			Configura = Configura & b
+			TiraAcentos = TiraAcentos & b
 		Next
 	End Function
 

@@ -1,6 +1,6 @@
 Partial Module Module1
 
-    Private b As String
+    Private MesbaseE12a As String
 
     Function AchaPrixElemEmop(c)
         Dim c1, compemop As String
@@ -175,13 +175,13 @@ Dim SalvaNumReg As Integer
           End If
       Exit Function
  ElseIf Len(c) = 12 Then             'inicia manipulação para achar preço em Emop
-   ' b only keeps a month before 1208. From 1208 on, the service file is named after that saved
-   ' month, and MesbaseE is overwritten with it.
+   ' MesbaseE12a only keeps a month before 1208. From 1208 on, the service file is named after
+   ' that saved month, and MesbaseE is overwritten with it.
    If Val(Mid$(MesbaseE, 3, 2) & Mid$(MesbaseE, 1, 2)) < 1208 Then
-      b = MesbaseE
+      MesbaseE12a = MesbaseE
    End If
    If Val(Mid$(MesbaseE, 3, 2) & Mid$(MesbaseE, 1, 2)) >= 1208 Then
-      MesbaseE = b
+      MesbaseE = MesbaseE12a
    End If
 
    compemop = Diretorio & "\EMOP" & MesbaseE & ".dcx"

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Partial Module Module1
-    Private d As String
+    Private MesbaseE13a As String
 
     Public Sub CarregaSCO()
 

@@ -5,8 +5,6 @@ Partial Module Module1
         'ATENCAO AGORA O A VEM COMO STRING E NAO MAIS EM VALOR 23122012
         If a = "000.000.000.000" Then Return ""
 
-        ' This local d hides the module's month field d, so nothing here changes the catalogue
-        ' month.
         Dim b, c, d, e As Integer
         b = XVal(Mid(a, 1, 3))
         c = XVal(Mid(a, 5, 3))
@@ -43,26 +41,26 @@ Partial Module Module1
         Dim ArquivoComEmop As String
 
         ' Swaps MMYY to YYMM so months compare in order: "0313" becomes 1303 and is accepted.
-        ' Earlier months keep the previous d.
+        ' Earlier months keep the previous MesbaseE13a.
         If Val(Mid(MesbaseE, 3, 2) & Mid(MesbaseE, 1, 2)) >= 1208 Then
-            d = MesbaseE
+            MesbaseE13a = MesbaseE
         End If
         ' No month was ever accepted, so fall back to 0812.
-        If d = "" Then
-            d = "0812"
+        If MesbaseE13a = "" Then
+            MesbaseE13a = "0812"
         End If
-        MesbaseE = d
+        MesbaseE = MesbaseE13a
 
         ' Each file number is closed before reopening; record lengths 350, 70 and 310 must match
         ' the catalogue files.
         FileClose(1)
-        ArquivoComEmop = Diretorio & "\emop13" & d & ".dcx"
+        ArquivoComEmop = Diretorio & "\emop13" & MesbaseE13a & ".dcx"
         FileOpen(1, ArquivoComEmop, OpenMode.Random, , , 350)
         FileClose(2)
         ArquivoComEmop = Diretorio & "\EMOPcompo13.dcx"
         FileOpen(2, ArquivoComEmop, OpenMode.Random, , , 70)
         FileClose(3)
-        ArquivoComEmop = Diretorio & "\Emel13" & d & ".dcx"
+        ArquivoComEmop = Diretorio & "\Emel13" & MesbaseE13a & ".dcx"
         FileOpen(3, ArquivoComEmop, OpenMode.Random, , , 310)
 
     End Sub
