@@ -30,11 +30,10 @@ Partial Public Class FRMserv
         ' exists.
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then Exit Sub
-            ' Window style 1 opens the program normally with focus.
-            retorno = Shell("C:\windows\system32\calc.exe", 1)
+            retorno = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus)
             Exit Sub
         End If
-        retorno = Shell("C:\WINDOWS\CALC.EXE", 1)
+        retorno = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus)
 
 
     End Sub
@@ -49,7 +48,7 @@ Partial Public Class FRMserv
         ' Opens today's notes file in the Diretorio folder; Notepad offers to create it when it
         ' does not exist.
         Dim A = "C:\windows\NOTEPAD.EXE " & Diretorio & ArqMemo
-        aa = Shell(A, 1)
+        aa = Shell(A, AppWinStyle.NormalFocus)
 
 
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class FRMserv
 
         Demo = True
 
-        Ch = Chr(13) ' último caracter dos catálogos
+        Ch = vbCr ' último caracter dos catálogos
         Ch2 = Ch & Ch
 
         Diretorio = CurDir()

@@ -196,9 +196,9 @@ Partial Public Class FRMserv
             If Dir("C:\windows\system32\calc.exe") = "" Then
                 Exit Sub
             End If
-            res0 = Shell("C:\windows\system32\calc.exe", 1, False)
+            res0 = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
         Else
-            res0 = Shell("C:\WINDOWS\CALC.EXE", 1, False)
+            res0 = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
         End If
     End Sub
 
@@ -212,7 +212,7 @@ Partial Public Class FRMserv
         arc = arc & ".txt"
         ' Diretorio is joined directly to the file name, so it must end with a path separator.
         prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        res0 = Shell(prc, 1, False)
+        res0 = Shell(prc, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -270,7 +270,7 @@ Partial Public Class FRMserv
         arc = Mid(arc, 4, 2) & Mid(arc, 1, 2) & Mid(arc, 7, 4)
         arc = arc & ".txt"
         prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        res0 = Shell(prc, 1, False)
+        res0 = Shell(prc, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -15,7 +15,7 @@ Partial Public Class FRMserv
         msg = msg & "* Clique sobre o código de uma re-utilizada. O procedimento vai eliminar a re-utilizada e incorporar seus insumos na composição." & Ch2
         msg = msg & "SUPORTE TÉCNICO :  tel/fax : (21)-5550 0100 " & Ch
         msg = msg & "down-loads e atualizações: www.orcamentos.example     e-mail  : suporte@orcamentos.example"
-        MsgBox(msg, 64, "")
+        MsgBox(msg, vbInformation, "")
     End Sub
 
     Private Sub DataGridView3_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
@@ -96,9 +96,9 @@ Partial Public Class FRMserv
         ' button does nothing.
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then Exit Sub
-            k = Shell("C:\windows\system32\calc.exe", 1, False)
+            k = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
         Else
-            k = Shell("C:\WINDOWS\CALC.EXE", 1, False)
+            k = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
         End If
     End Sub
 
@@ -111,7 +111,7 @@ Partial Public Class FRMserv
         msg = msg & "Rua Exemplo 100 casa 1  CEP 00000-000 - Rio de Janeiro-RJ" & Ch
         msg = msg & " suporte@orcamentos.example   www.orcamentos.example  tel : (21) 5550 0100" & Ch & Ch
         msg = msg + "versão 4 - 22/07/2011"
-        MsgBox(msg, 64, "")
+        MsgBox(msg, vbInformation, "")
     End Sub
 
     Private Sub Button52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button52.Click

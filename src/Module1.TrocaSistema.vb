@@ -6,8 +6,7 @@ Partial Module Module1
     Public Sub SaiDoObrelix()
         ' 16 11 07 testa para ver se existe uma planilha não gravada aberta
         If Trim(MatrizPlan(2)) <> "" Or Trim(MatrizSel(1)) <> "" Then
-            ' Style 4 shows Yes/No buttons and 7 is the No answer, so No cancels the exit.
-            If MsgBox("Orçamento/seleção de itens aberto(s). " & "Sai sem gravar ?", 4) = 7 Then
+            If MsgBox("Orçamento/seleção de itens aberto(s). " & "Sai sem gravar ?", vbYesNo) = vbNo Then
                 Exit Sub
             End If
         End If
