@@ -506,7 +506,7 @@ Partial Public Class FRMserv
         If Sistema = "E" Then VScrollBar1.Maximum = UBound(EmopSER)
         ' The "e" catalogue range is the length of open file number 1 divided by 350, so 35,000
         ' bytes gives a maximum of 100.
-        If Sistema = "e" Then VScrollBar1.Maximum = CInt(LOF(1) / 350)
+        If Sistema = "e" Then VScrollBar1.Maximum = LOF(1) / 350
         If Sistema = "F" Then VScrollBar1.Maximum = UBound(RioSer)
         If Sistema = "S" Then VScrollBar1.Maximum = UBound(SnpServ)
 

@@ -467,7 +467,7 @@ Partial Public Class FRMserv
                 ' A negative result from AchaRF is made positive, so its magnitude is used as the
                 ' row either way.
                 If RF < 0 Then
-                    RF = CLng(-1 * RF)
+                    RF = -1 * RF
                 End If
                 EncheQuadroSCO(RF)
 
@@ -478,7 +478,7 @@ Partial Public Class FRMserv
                 CarregaSinapi()
                 TextBox2.Text = "preços " & strt
                 RS = AchaRS(TextBox1.Text)
-                If RS < 0 Then RS = CLng(-1 * RS)
+                If RS < 0 Then RS = -1 * RS
 
                 GridElemS = False
                 EncheQuadroSNP(RS)

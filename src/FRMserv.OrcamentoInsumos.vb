@@ -26,7 +26,7 @@ Partial Public Class FRMserv
 
         ' MatrizPlan(1) is the header record, always written by recompoeMatrizPlan, and
         ' MatrizPlan(2) the first item; if it is blank, the budget has no lines.
-        If Trim(CStr(MatrizPlan(2))) = "" Then
+        If Trim(MatrizPlan(2)) = "" Then
             MsgBox("Nenhum orçamento carregado. Impossível prosseguir.")
             Exit Sub
         End If
@@ -35,7 +35,7 @@ Partial Public Class FRMserv
         For Nplan = 2 To UBound(MatrizPlan)
             ' Each plan record keeps the item code in columns 17 to 31, the layout written when
             ' the plan is rebuilt after a deletion.
-            codigo1 = Trim(Mid(CStr(MatrizPlan(Nplan)), 17, 15))
+            codigo1 = Trim(Mid(MatrizPlan(Nplan), 17, 15))
             ' A 13-character code counts as the EMOP 13a edition and a 12-character code as plain
             ' EMOP, so the two editions count as different systems.
             If Len(codigo1) = 13 And EhCodEmop(codigo1) Then Emop13aOk = 1
@@ -86,8 +86,8 @@ Partial Public Class FRMserv
         msg = msg & " o mês atual de SEU SISTEMA :" & Ch & Ch
         ' Header columns 987 to 990 hold the base month as MMYY and are shown as MM/YY; for
         ' example "0314" is shown as "03/14".
-        msg = msg & "mês base de seu SEU ORÇAMENTO : " & Mid(CStr(MatrizPlan(1)), 987, 2) & "/" & _
-            Mid(CStr(MatrizPlan(1)), 989, 2) & Ch & Ch
+        msg = msg & "mês base de seu SEU ORÇAMENTO : " & Mid(MatrizPlan(1), 987, 2) & "/" & _
+            Mid(MatrizPlan(1), 989, 2) & Ch & Ch
 
         msg = msg & "mês base de SEU SISTEMA :" & Ch
         msg = msg & "EMOP :" & Mid(MesbaseE, 1, 2) & "/" & Mid(MesbaseE, 3, 2) & Ch
@@ -104,9 +104,9 @@ Partial Public Class FRMserv
         ' The grid is read from row 0 and stops at the first row whose code, quantity and
         ' description are all blank.
         Do
-            codigo1 = Trim(CStr(DataGridView4.Rows(linha).Cells(1).Value))
-            qtd = Trim(CStr(DataGridView4.Rows(linha).Cells(5).Value))
-            msg = Trim(CStr(DataGridView4.Rows(linha).Cells(2).Value))
+            codigo1 = Trim(DataGridView4.Rows(linha).Cells(1).Value)
+            qtd = Trim(DataGridView4.Rows(linha).Cells(5).Value)
+            msg = Trim(DataGridView4.Rows(linha).Cells(2).Value)
             If codigo1 + qtd + msg = "" Then Exit Do
 
             If EhCodEmop(codigo1) Then EncheMatrizCompoEmop(codigo1)
@@ -227,7 +227,7 @@ Partial Public Class FRMserv
             j += 1
             ' The row starting "4 - ITENS NÃO" opens the non-reduced section, and the "***" row
             ' ends the grid. Row 0 is not checked.
-            If Mid(CStr(DataGridView3.Rows(j).Cells(1).Value), 1, 13) = "4 - ITENS NÃO" Then linha = j
+            If Mid(DataGridView3.Rows(j).Cells(1).Value, 1, 13) = "4 - ITENS NÃO" Then linha = j
             If DataGridView3.Rows(j).Cells(1).Value = "***" Then Exit Do
         Loop
 
@@ -294,13 +294,13 @@ Partial Public Class FRMserv
 
         Do
 
-            codigo1 = Trim(CStr(DataGridView4.Rows(j).Cells(0).Value))
-            codigo2 = Trim(CStr(DataGridView4.Rows(j).Cells(1).Value))
-            descri = Trim(CStr(DataGridView4.Rows(j).Cells(2).Value))
+            codigo1 = Trim(DataGridView4.Rows(j).Cells(0).Value)
+            codigo2 = Trim(DataGridView4.Rows(j).Cells(1).Value)
+            descri = Trim(DataGridView4.Rows(j).Cells(2).Value)
 
-            rt = Trim(CStr(DataGridView4.Rows(j).Cells(3).Value))
-            qtd = TrocaVirgula(Trim(CStr(DataGridView4.Rows(j).Cells(4).Value)))
-            time1 = TrocaVirgula(Trim(CStr(DataGridView4.Rows(j).Cells(5).Value)))
+            rt = Trim(DataGridView4.Rows(j).Cells(3).Value)
+            qtd = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(4).Value))
+            time1 = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(5).Value))
 
             'traps necessárias
             If (codigo1 + codigo2 + descri + rt + time1) = "" And j > 1 Then Exit Do

@@ -45,7 +45,7 @@ Public Class FRMwords
                 FRMserv.ProgressBar1.Visible = True
                 ' Percentage of records scanned, e.g. KW 250 of 1000 gives 25; KW never exceeds
                 ' the bound here, so it stays within 100.
-                FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(EmopSER)))
+                FRMserv.ProgressBar1.Value = (KW * 100) / UBound(EmopSER)
                 LinhaEncontrada = False
                 Igual2 = False
                 ' Every start position is tried: the first word only matches where it still fits,
@@ -106,7 +106,7 @@ Public Class FRMwords
                     FileGet(1, Origem1, KW, True)
                     Origem1 = Trim(Mid(Origem1, 15, 250))
                     FRMserv.ProgressBar1.Visible = True
-                    FRMserv.ProgressBar1.Value = CInt(((KW * 100) / (LOF(1) / 350)))
+                    FRMserv.ProgressBar1.Value = (KW * 100) / (LOF(1) / 350)
                     LinhaEncontrada = False
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)
@@ -151,7 +151,7 @@ Public Class FRMwords
                     If KW > UBound(RioSer) Then Exit Do
                     Origem1 = Trim(Mid(RioSer(KW), 12, 1800)) '------> sco, coloca em origem a descrição do serviço
                     FRMserv.ProgressBar1.Visible = True
-                    FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(RioSer)))
+                    FRMserv.ProgressBar1.Value = (KW * 100) / UBound(RioSer)
                     LinhaEncontrada = False
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)
@@ -193,7 +193,7 @@ Public Class FRMwords
                     If KW > UBound(SnpServ) Then Exit Do
                     Origem1 = Trim(Mid(SnpServ(KW), 17, 300)) '------> snp, coloca em origem a descrição do serviço
                     FRMserv.ProgressBar1.Visible = True
-                    FRMserv.ProgressBar1.Value = CInt(((KW * 100) / UBound(SnpServ)))
+                    FRMserv.ProgressBar1.Value = (KW * 100) / UBound(SnpServ)
                     LinhaEncontrada = False
                     Igual2 = False
                     LimiteBusca3 = Len(Origem1)

@@ -285,7 +285,7 @@ End Function
 Function EhCodEmop(C As Object) As Boolean
 ' C is ByRef, so the caller's value is trimmed too. Example of a valid 12-character code:
 ' "12.345.678-9".
-C = Trim$(CStr(C))
+C = Trim$(C)
 EhCodEmop = False
 If Len(C) < 12 Then                                          'codigo abaixo de 12 dígitos? : Não é código válido
 ElseIf Len(C) > 13 Then
@@ -301,7 +301,7 @@ End Function
 Function EhCodSCO(c)
      ' c is ByRef and is trimmed in place. Val of letters is also 0, so "AB 12.34.5678" passes as
      ' well as "00 12.34.5678".
-     c = Trim$(CStr(c))
+     c = Trim$(c)
      EhCodSCO = False
  If Len(c) <> 13 Then
  ElseIf Mid$(c, 3, 1) <> " " Then
@@ -315,7 +315,7 @@ End Function
 
 Function EhCodSINAPI(c) 'Rev. 4.0.0 (04/03/2011)
  Dim XX As Integer
-     c = Trim$(CStr(c))
+     c = Trim$(c)
      EhCodSINAPI = False
  ' This rejects empty text and all-zero codes such as "000".
  If Val(c) = 0 Then Exit Function               '1o controle: Não numérico. Não é código SINAPI

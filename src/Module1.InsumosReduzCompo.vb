@@ -174,7 +174,7 @@ Partial Module Module1
         For j = 1 To 1000
             If MatrizCompo(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
             ' Scales each loaded quantity by CR's consumption. For example, 0.5 × 4 gives 2.
-            k = CSng(XVal(Consumo) * XVal(Mid(MatrizCompo(j), 17, 17)))
+            k = XVal(Consumo) * XVal(Mid(MatrizCompo(j), 17, 17))
             ' The Mid$ statement writes over text in place, so the field is blanked first.
             ' Otherwise a shorter number would leave old digits behind.
             Mid$(MatrizCompo(j), 17, 17) = Space(17)

@@ -49,7 +49,7 @@ Friend Module Apoio
     ' The first row of a grid whose cell col holds texto, or -1.
     Function Linha(ByVal grade As DataGridView, ByVal col As Integer, ByVal texto As String) As Integer
         For Each r As DataGridViewRow In grade.Rows
-            If Trim(CStr(r.Cells(col).Value)) = texto Then Return r.Index
+            If Trim(r.Cells(col).Value) = texto Then Return r.Index
         Next
         Return -1
     End Function
