@@ -1,8 +1,4 @@
 Partial Module Module1
-#Region "variaveidsglobais"
-
-    '
-
 
     Public Sub EncheGridServ()
 
@@ -270,7 +266,5 @@ fimplan:
         PontoInvezDeVirgula = a
 
     End Function
-
-#End Region
 
 End Module

@@ -236,7 +236,6 @@ Public Class OrcamentoTests
         Next
     End Sub
 
-    ' Issue 9: Enter, an empty budget, the header on inclusion, cents.
     <Fact>
     Sub QuantidadeDigitadaComEnter_RecalculaALinha()
         Dim f = AbreComSelecao()
@@ -283,7 +282,6 @@ Public Class OrcamentoTests
         Assert.Equal("79.20 9.97", f.DataGridView4.Rows(0).Cells(6).Value & " " & f.DataGridView4.Rows(1).Cells(6).Value)
     End Sub
 
-    ' Issue 13: deleting the last line, an empty budget, 13a after "muda mês".
     <Fact>
     Sub ExcluiItemEInsumos_OrcamentoVazioOuDeUmaLinha()
         Dim f = Abre()
@@ -318,7 +316,7 @@ Public Class OrcamentoTests
         Assert.Equal("12.005.0010-0", f.TextBox1.Text)
     End Sub
 
-    ' Issue 17: a 13a line is priced from the 13a file of the month typed, or marked when that month
+    ' A 13a line is priced from the 13a file of the month typed, or marked when that month
     ' has none.
     <Fact>
     Sub MudaMesComLinha13a_PrecoDoMesDigitadoOuMarcada()
@@ -342,7 +340,7 @@ Public Class OrcamentoTests
         Assert.Null(g.Rows(1).DefaultCellStyle.Font)
     End Sub
 
-    ' Issue 18: the inputs of a budget are priced in its own system, not in the one page 1 shows.
+    ' The inputs of a budget are priced in its own system, not in the one page 1 shows.
     <Fact>
     Sub InsumosDoOrcamento_NoSistemaDoOrcamento()
         Dim f = Abre()
