@@ -15,19 +15,16 @@ Partial Module Module1
         ' tax, the two prices and the note.
         Dim MatrizMone(UBound(MatrizCompo) + UBound(MatrizNaoReduzidos) + 24, 8) As String
         Dim prix As Single
-        Dim cum As Single
         Dim tot As Single
         Dim NumEle As Integer
-        Dim debute As String
-        Dim monela As String
+        Dim Texto As String
+        Dim TipoEle As String
         Dim qte As Single
         Dim tx As Single
         Dim Ajout As Single
-        Dim s As Single
         Dim I As Integer
         Dim R As Integer
         Dim B As Integer
-        Dim Compteur As Integer
 
         ' The end marker in the first slot means the item has no records at all.
         If MatrizCompo(1) = "ZZZZZZZZZZZZZZZZZZZZ" Then
@@ -45,41 +42,41 @@ Partial Module Module1
         For I = 1 To UBound(MatrizCompo)
             If MatrizCompo(I) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
 
-            monela = ""
+            TipoEle = ""
             ' Record layout is: column 1 is the type letter, 2-16 the code, 17-33 the quantity,
             ' and 34-37 the loss %. Codes of 5 characters are looked up in EmopEle and codes of 9
             ' in RioEle. Records with any other code length are skipped in every section.
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then monela = "E"
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then monela = "F"
-            If monela = "" Then GoTo 10
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then TipoEle = "E"
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then TipoEle = "F"
+            If TipoEle = "" Then GoTo 10
 
             If Trim(Mid(MatrizCompo(I), 1, 1)) = "E" Then
                 R = R + 1
                 MatrizMone(R, 1) = Trim(Mid(MatrizCompo(I), 2, 15))
 
-                If monela = "E" Then
+                If TipoEle = "E" Then
                     ' The two tables use different fixed offsets. EmopEle has the description at 7
                     ' (40 chars) and the unit at 47 (5). RioEle has them at 11 (100) and 111 (10).
                     NumEle = AchaElemEmop(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(EmopEle(NumEle), 7, 40))
+                    Texto = Trim(Mid(EmopEle(NumEle), 7, 40))
                 End If
 
-                If monela = "F" Then
+                If TipoEle = "F" Then
                     NumEle = AchaElemSCO(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(RioEle(NumEle), 11, 100))
+                    Texto = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
                 ' Keeps the first letter and lowercases the rest, so "AREIA FINA" becomes "Areia
                 ' fina".
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
+                MatrizMone(R, 2) = Left(Texto, 1) + LCase(Mid(Texto, 2))
 
-                If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
-                If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
+                If TipoEle = "E" Then Texto = Trim(Mid(EmopEle(NumEle), 47, 5))
+                If TipoEle = "F" Then Texto = Trim(Mid(RioEle(NumEle), 111, 10))
 
-                MatrizMone(R, 3) = debute
+                MatrizMone(R, 3) = Texto
 
-                If monela = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
-                If monela = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
                 ' Equipment prices show 8 decimals, while the other sections show 4.
                 MatrizMone(R, 4) = Format(prix, "###0.00000000")
 
@@ -110,34 +107,34 @@ Partial Module Module1
         For I = 1 To UBound(MatrizCompo)
             If MatrizCompo(I) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
 
-            monela = ""
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then monela = "E"
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then monela = "F"
-            If monela = "" Then GoTo 20
+            TipoEle = ""
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then TipoEle = "E"
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then TipoEle = "F"
+            If TipoEle = "" Then GoTo 20
 
             If Trim(Mid(MatrizCompo(I), 1, 1)) = "M" Then
                 R = R + 1
                 MatrizMone(R, 1) = Trim(Mid(MatrizCompo(I), 2, 15))
 
-                If monela = "E" Then
+                If TipoEle = "E" Then
                     NumEle = AchaElemEmop(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(EmopEle(NumEle), 7, 40))
+                    Texto = Trim(Mid(EmopEle(NumEle), 7, 40))
                 End If
 
-                If monela = "F" Then
+                If TipoEle = "F" Then
                     NumEle = AchaElemSCO(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(RioEle(NumEle), 11, 100))
+                    Texto = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
+                MatrizMone(R, 2) = Left(Texto, 1) + LCase(Mid(Texto, 2))
 
-                If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
-                If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
+                If TipoEle = "E" Then Texto = Trim(Mid(EmopEle(NumEle), 47, 5))
+                If TipoEle = "F" Then Texto = Trim(Mid(RioEle(NumEle), 111, 10))
 
-                MatrizMone(R, 3) = debute
+                MatrizMone(R, 3) = Texto
 
-                If monela = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
-                If monela = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
                 MatrizMone(R, 4) = Format(prix, "###0.0000")
 
                 qte = XVal(Trim(Mid(MatrizCompo(I), 17, 17)))
@@ -165,34 +162,34 @@ Partial Module Module1
         For I = 1 To UBound(MatrizCompo)
             If MatrizCompo(I) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
 
-            monela = ""
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then monela = "E"
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then monela = "F"
-            If monela = "" Then GoTo 30
+            TipoEle = ""
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then TipoEle = "E"
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then TipoEle = "F"
+            If TipoEle = "" Then GoTo 30
 
             If Trim(Mid(MatrizCompo(I), 1, 1)) = "H" Then
                 R = R + 1
                 MatrizMone(R, 1) = Trim(Mid(MatrizCompo(I), 2, 15))
 
-                If monela = "E" Then
+                If TipoEle = "E" Then
                     NumEle = AchaElemEmop(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(EmopEle(NumEle), 7, 40))
+                    Texto = Trim(Mid(EmopEle(NumEle), 7, 40))
                 End If
 
-                If monela = "F" Then
+                If TipoEle = "F" Then
                     NumEle = AchaElemSCO(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(RioEle(NumEle), 11, 100))
+                    Texto = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
+                MatrizMone(R, 2) = Left(Texto, 1) + LCase(Mid(Texto, 2))
 
-                If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
-                If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
+                If TipoEle = "E" Then Texto = Trim(Mid(EmopEle(NumEle), 47, 5))
+                If TipoEle = "F" Then Texto = Trim(Mid(RioEle(NumEle), 111, 10))
 
-                MatrizMone(R, 3) = debute
+                MatrizMone(R, 3) = Texto
 
-                If monela = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
-                If monela = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
                 MatrizMone(R, 4) = Format(prix, "###0.0000")
 
                 qte = XVal(Trim(Mid(MatrizCompo(I), 17, 17)))
@@ -219,34 +216,34 @@ Partial Module Module1
         For I = 1 To UBound(MatrizCompo)
             If MatrizCompo(I) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
 
-            monela = ""
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then monela = "E"
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then monela = "F"
-            If monela = "" Then GoTo 40
+            TipoEle = ""
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then TipoEle = "E"
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then TipoEle = "F"
+            If TipoEle = "" Then GoTo 40
 
             If Trim(Mid(MatrizCompo(I), 1, 1)) = "R" Then
                 R = R + 1
                 MatrizMone(R, 1) = Trim(Mid(MatrizCompo(I), 2, 15))
 
-                If monela = "E" Then
+                If TipoEle = "E" Then
                     NumEle = AchaElemEmop(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(EmopEle(NumEle), 7, 40))
+                    Texto = Trim(Mid(EmopEle(NumEle), 7, 40))
                 End If
 
-                If monela = "F" Then
+                If TipoEle = "F" Then
                     NumEle = AchaElemSCO(Trim(Mid(MatrizCompo(I), 2, 15)))
-                    debute = Trim(Mid(RioEle(NumEle), 11, 100))
+                    Texto = Trim(Mid(RioEle(NumEle), 11, 100))
                 End If
 
-                MatrizMone(R, 2) = Left(debute, 1) + LCase(Mid(debute, 2))
+                MatrizMone(R, 2) = Left(Texto, 1) + LCase(Mid(Texto, 2))
 
-                If monela = "E" Then debute = Trim(Mid(EmopEle(NumEle), 47, 5))
-                If monela = "F" Then debute = Trim(Mid(RioEle(NumEle), 111, 10))
+                If TipoEle = "E" Then Texto = Trim(Mid(EmopEle(NumEle), 47, 5))
+                If TipoEle = "F" Then Texto = Trim(Mid(RioEle(NumEle), 111, 10))
 
-                MatrizMone(R, 3) = debute
+                MatrizMone(R, 3) = Texto
 
-                If monela = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
-                If monela = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "E" Then prix = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(I), 2, 15))))
+                If TipoEle = "F" Then prix = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(I), 2, 15))))
                 MatrizMone(R, 4) = Format(prix, "###0.0000")
 
                 qte = XVal(Trim(Mid(MatrizCompo(I), 17, 17)))
@@ -266,19 +263,19 @@ Partial Module Module1
 40:     Next I
 
         '''''''''''''''''''''' TRIBUTOS SOBRE FATURAMENTO '''''''
-        TOT = Int(tot * 100) / 100
+        tot = Int(tot * 100) / 100
 
-        ' In VB, TOT and tot are the same variable. The sum above was truncated, not rounded, to
-        ' cents (123.456 becomes 123.45), and the tax below is computed on that truncated value.
+        ' The sum above was truncated, not rounded, to cents (123.456 becomes 123.45), and the tax
+        ' below is computed on that truncated value.
         Ajout = 0
 
         For I = 1 To UBound(MatrizCompo)
             If MatrizCompo(I) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
 
-            monela = ""
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then monela = "E"
-            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then monela = "F"
-            If monela = "" Then GoTo 41
+            TipoEle = ""
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 5 Then TipoEle = "E"
+            If Len(Trim(Mid(MatrizCompo(I), 2, 15))) = 9 Then TipoEle = "F"
+            If TipoEle = "" Then GoTo 41
 
             ' Only columns 2-10 are compared. The "DIVERSOS" header appears only when this record
             ' exists. The 7.12 rate is written both here for display and in the formula below, so
@@ -291,7 +288,7 @@ Partial Module Module1
                 MatrizMone(R, 2) = "tributos sobre faturamento"
                 MatrizMone(R, 3) = "%"
                 MatrizMone(R, 4) = "7.12"
-                MatrizMone(R, 7) = Format(TOT, "###0.00")
+                MatrizMone(R, 7) = Format(tot, "###0.00")
 
                 ' This is also truncated to cents. For example, a total of 100.99 gives 7.190488,
                 ' which becomes 7.19.
@@ -305,18 +302,17 @@ Partial Module Module1
         tot = tot + Ajout
 
         Dim ULimite As Integer
-        Dim DosZero As String
 
-        Dim topa As Boolean
-        topa = False
+        Dim TemNaoReduzidos As Boolean
+        TemNaoReduzidos = False
 
         ' UBound on a 2-D array returns the first dimension, so this counts rows. A single row
         ' with a non-blank code is enough to show the section.
         For I = 1 To UBound(MatrizNaoReduzidos)
-            If Trim(MatrizNaoReduzidos(I, 1)) <> "" Then topa = True
+            If Trim(MatrizNaoReduzidos(I, 1)) <> "" Then TemNaoReduzidos = True
         Next I
 
-        If topa = False Then GoTo 45
+        If TemNaoReduzidos = False Then GoTo 45
 
         R = R + 2
         MatrizMone(R, 2) = "4 - ITENS NÃO REDUZIDOS (não foi achada a composição)"
@@ -338,7 +334,7 @@ Partial Module Module1
                 MatrizMone(R, 8) = MatrizNaoReduzidos(I, 8)
 
                 ' These amounts are added after the tax, so they are not part of the tax base.
-                TOT = TOT + XVal(MatrizNaoReduzidos(I, 8))
+                tot = tot + XVal(MatrizNaoReduzidos(I, 8))
 
             End If
         Next I
@@ -347,7 +343,7 @@ Partial Module Module1
         MatrizMone(R, 2) = "***"
         MatrizMone(R, 6) = "PREÇO"
         MatrizMone(R, 7) = "COMPOSTO"
-        MatrizMone(R, 8) = Format(TOT, "###0.00")
+        MatrizMone(R, 8) = Format(tot, "###0.00")
 
         ' When p starts with "R", its first two characters are dropped, so "Rx15.00" is shown as
         ' "15.00".
@@ -359,11 +355,11 @@ Partial Module Module1
         MatrizMone(R, 7) = "ADOTADO"
         MatrizMone(R, 8) = p
 
-        Dim GOZ As Integer
+        Dim LinhasEmBranco As Integer
 
-        ' monela holds the value from the last record examined in the tax loop, so this branch
+        ' TipoEle holds the value from the last record examined in the tax loop, so this branch
         ' follows the code length of that final record.
-        If monela = "E" Then
+        If TipoEle = "E" Then
 
             ULimite = UBound(MatrizMone)
 
@@ -371,12 +367,12 @@ Partial Module Module1
             ' unused tail of the array. The first two of those blanks are still added to the grid.
             For B = 1 To ULimite
                 If Trim(MatrizMone(B, 1)) & Trim(MatrizMone(B, 2)) = "" Then
-                    GOZ = GOZ + 1
+                    LinhasEmBranco = LinhasEmBranco + 1
                 Else
-                    GOZ = 0
+                    LinhasEmBranco = 0
                 End If
 
-                If GOZ >= 3 Then Exit For
+                If LinhasEmBranco >= 3 Then Exit For
 
                 FRMserv.DataGridView3.Rows.Add(MatrizMone(B, 1), MatrizMone(B, 2) _
                     , MatrizMone(B, 3), MatrizMone(B, 4), MatrizMone(B, 5), MatrizMone(B, 6) _
@@ -410,12 +406,12 @@ Partial Module Module1
 
             For B = 1 To ULimite
                 If Trim(MatrizMone(B, 1)) & Trim(MatrizMone(B, 2)) = "" Then
-                    GOZ = GOZ + 1
+                    LinhasEmBranco = LinhasEmBranco + 1
                 Else
-                    GOZ = 0
+                    LinhasEmBranco = 0
                 End If
 
-                If GOZ >= 3 Then Exit For
+                If LinhasEmBranco >= 3 Then Exit For
 
                 FRMserv.DataGridView3.Rows.Add(MatrizMone(B, 1), MatrizMone(B, 2) _
                     , MatrizMone(B, 3), MatrizMone(B, 4), MatrizMone(B, 5), MatrizMone(B, 6) _

@@ -1,25 +1,23 @@
 Partial Module Module1
 
     Public Sub EncheGridCompo13a(ByVal p)
-        Dim JKL As Integer
+        Dim LinhasEmBranco As Integer
 
-        Dim TRC As String
+        Dim Registro As String
         Dim descricao As String
-        ' This local RE hides the module-level RE, so the record numbers found here are never
-        ' stored in Module1.RE.
-        Dim RE As Integer
+        Dim NumEle As Integer
 
         Dim Recno As Integer
-        Dim inbrancos As Boolean
+        Dim TemNaoReduzidos As Boolean
         ' Rows and columns are used from 1, so row 0 and column 0 stay empty; the row capacity
         ' follows the size of MatrizCompo and MatrizNaoReduzidos, with 18 rows for the section
         ' titles, the blank rows and the two prices.
         Dim Matriz(UBound(MatrizCompo) + UBound(MatrizNaoReduzidos) + 18, 8) As String
         Dim PrecoUnitario As Single
-        Dim Produtividade As Single, total As Single
+        Dim Produtividade As Single
         Dim desoneracao As String
         Dim CustoImediato As Single
-        Dim LEMOP As Single
+        Dim Perda As Single
         Dim totalcomposto As Single
         Dim II As Integer
 
@@ -46,27 +44,26 @@ Partial Module Module1
                 ' Line layout: characters 2-16 hold the code, 17-33 the quantity and 34-37 the
                 ' loss percentage.
                 Matriz(Recno, 1) = Trim(Mid(MatrizCompo(II), 2, 15))
-                RE = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
-                TRC = Space(310)
-                ' This reads fixed-length record RE from file number 3, which must already be
+                NumEle = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
+                Registro = Space(310)
+                ' This reads fixed-length record NumEle from file number 3, which must already be
                 ' open. In the 310-character record, characters 25-274 hold the description,
                 ' 275-289 the unit price and 290-299 the unit.
-                FileGet(3, TRC, RE, True)
-                descricao = Trim(Mid(TRC, 25, 250))
+                FileGet(3, Registro, NumEle, True)
+                descricao = Trim(Mid(Registro, 25, 250))
                 Matriz(Recno, 2) = Left(descricao, 1) & LCase(Mid(descricao, 2))
-                descricao = Trim(Mid(TRC, 290, 10))
-                Matriz(Recno, 3) = descricao
-                PrecoUnitario = XVal(Trim(Mid(TRC, 275, 15)))
+                Matriz(Recno, 3) = Trim(Mid(Registro, 290, 10))
+                PrecoUnitario = XVal(Trim(Mid(Registro, 275, 15)))
                 Matriz(Recno, 4) = Format(PrecoUnitario, "###0.00000000")
 
                 Produtividade = XVal(Trim(Mid(MatrizCompo(II), 17, 17)))
                 Matriz(Recno, 5) = Format(Produtividade, "###0.00000000")
-                LEMOP = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
-                Matriz(Recno, 6) = Format(LEMOP, "###0.00")
+                Perda = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
+                Matriz(Recno, 6) = Format(Perda, "###0.00")
 
                 ' Worked example: a quantity of 2 with a loss of 10 gives 0.2 extra, so 2.2 is
                 ' shown. At a unit price of 5 the cost is 11.
-                CustoImediato = Produtividade * LEMOP / 100
+                CustoImediato = Produtividade * Perda / 100
 
                 Matriz(Recno, 7) = Format(Produtividade + CustoImediato, "###0.00000000")
 
@@ -87,26 +84,24 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(II), 1, 1)) = "M" Then
                 Recno = Recno + 1
                 Matriz(Recno, 1) = Trim(Mid(MatrizCompo(II), 2, 15))
-                RE = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
-                TRC = Space(310)
-                FileGet(3, TRC, RE, True)
-                descricao = Trim(Mid(TRC, 25, 250))
-                descricao = Trim(Mid(TRC, 25, 250))
+                NumEle = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
+                Registro = Space(310)
+                FileGet(3, Registro, NumEle, True)
+                descricao = Trim(Mid(Registro, 25, 250))
                 ' The description is set only when it is longer than two characters. Otherwise the
                 ' cell stays empty.
                 If Len(descricao) > 2 Then Matriz(Recno, 2) = Left(descricao, 1) & LCase(Right(descricao, Len(descricao) - 1))
                 ' desoneracao is always "e" here, so the unit is always read.
-                If desoneracao = "e" Then descricao = Trim(Mid(TRC, 290, 10))
+                If desoneracao = "e" Then descricao = Trim(Mid(Registro, 290, 10))
                 Matriz(Recno, 3) = descricao
-                descricao = Trim(Mid(TRC, 275, 15))
-                PrecoUnitario = XVal(descricao)
+                PrecoUnitario = XVal(Trim(Mid(Registro, 275, 15)))
                 Matriz(Recno, 4) = Format(PrecoUnitario, "###0.0000")
                 Produtividade = XVal(Trim(Mid(MatrizCompo(II), 17, 17)))
                 Matriz(Recno, 5) = Format(Produtividade, "###0.00000000")
-                LEMOP = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
-                Matriz(Recno, 6) = Format(LEMOP, "###0.00")
+                Perda = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
+                Matriz(Recno, 6) = Format(Perda, "###0.00")
 
-                CustoImediato = Produtividade * LEMOP / 100
+                CustoImediato = Produtividade * Perda / 100
                 Matriz(Recno, 7) = Format(Produtividade + CustoImediato, "###0.00000000")
 
                 CustoImediato = PrecoUnitario * (Produtividade + CustoImediato)
@@ -123,22 +118,20 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(II), 1, 1)) = "H" Then
                 Recno = Recno + 1
                 Matriz(Recno, 1) = Trim(Mid(MatrizCompo(II), 2, 15))
-                RE = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
-                TRC = Space(310)
-                FileGet(3, TRC, RE, True)
-                descricao = Trim(Mid(TRC, 25, 250))
+                NumEle = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
+                Registro = Space(310)
+                FileGet(3, Registro, NumEle, True)
+                descricao = Trim(Mid(Registro, 25, 250))
                 Matriz(Recno, 2) = Left(descricao, 1) & LCase(Mid(descricao, 2))
-                descricao = Trim(Mid(TRC, 290, 10))
-                Matriz(Recno, 3) = descricao
-                descricao = Trim(Mid(TRC, 275, 15))
-                PrecoUnitario = XVal(descricao)
+                Matriz(Recno, 3) = Trim(Mid(Registro, 290, 10))
+                PrecoUnitario = XVal(Trim(Mid(Registro, 275, 15)))
                 Matriz(Recno, 4) = Format(PrecoUnitario, "###0.0000")
                 Produtividade = XVal(Trim(Mid(MatrizCompo(II), 17, 17)))
                 Matriz(Recno, 5) = Format(Produtividade, "###0.00000000")
-                LEMOP = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
-                Matriz(Recno, 6) = Format(LEMOP, "###0.00")
+                Perda = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
+                Matriz(Recno, 6) = Format(Perda, "###0.00")
 
-                CustoImediato = Produtividade * LEMOP / 100
+                CustoImediato = Produtividade * Perda / 100
                 Matriz(Recno, 7) = Format(Produtividade + CustoImediato, "###0.00000000")
 
                 CustoImediato = PrecoUnitario * (Produtividade + CustoImediato)
@@ -155,22 +148,20 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(II), 1, 1)) = "R" Then
                 Recno = Recno + 1
                 Matriz(Recno, 1) = Trim(Mid(MatrizCompo(II), 2, 15))
-                RE = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
-                TRC = Space(310)
-                FileGet(3, TRC, RE, True)
-                descricao = Trim(Mid(TRC, 25, 250))
+                NumEle = AchaElemEmop13a(Trim(Mid(MatrizCompo(II), 2, 15)))
+                Registro = Space(310)
+                FileGet(3, Registro, NumEle, True)
+                descricao = Trim(Mid(Registro, 25, 250))
                 Matriz(Recno, 2) = Left(descricao, 1) & LCase(Mid(descricao, 2))
-                descricao = Trim(Mid(TRC, 290, 10))
-                Matriz(Recno, 3) = descricao
-                descricao = Trim(Mid(TRC, 275, 15))
-                PrecoUnitario = XVal(descricao)
+                Matriz(Recno, 3) = Trim(Mid(Registro, 290, 10))
+                PrecoUnitario = XVal(Trim(Mid(Registro, 275, 15)))
                 Matriz(Recno, 4) = Format(PrecoUnitario, "###0.0000")
                 Produtividade = XVal(Trim(Mid(MatrizCompo(II), 17, 17)))
                 Matriz(Recno, 5) = Format(Produtividade, "###0.00000000")
-                LEMOP = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
-                Matriz(Recno, 6) = Format(LEMOP, "###0.00")
+                Perda = XVal(Trim(Mid(MatrizCompo(II), 34, 4)))
+                Matriz(Recno, 6) = Format(Perda, "###0.00")
 
-                CustoImediato = Produtividade * LEMOP / 100
+                CustoImediato = Produtividade * Perda / 100
                 Matriz(Recno, 7) = Format(Produtividade + CustoImediato, "###0.00000000")
 
                 CustoImediato = PrecoUnitario * (Produtividade + CustoImediato)
@@ -181,14 +172,14 @@ Partial Module Module1
         ' This truncates to cents rather than rounding: 12.3499 becomes 12.34. It happens before
         ' the unreduced items are added, so their costs are summed untruncated.
         totalcomposto = Int(totalcomposto * 100) / 100
-        inbrancos = False
+        TemNaoReduzidos = False
         For II = 1 To UBound(MatrizNaoReduzidos)
             If Trim(MatrizNaoReduzidos(II, 1)) <> "" Then
-                inbrancos = True
+                TemNaoReduzidos = True
             End If
         Next
 
-        If inbrancos = False Then
+        If TemNaoReduzidos = False Then
         Else
             Recno = Recno + 2
             Matriz(Recno, 2) = "4 - ITENS NÃO REDUZIDOS (não foi achada a composição)"
@@ -229,11 +220,11 @@ Partial Module Module1
         ' empty, so only the trailing empty rows are cut.
         For II = 1 To UBound(Matriz)
             If Trim(Matriz(II, 1)) & Trim(Matriz(II, 2)) = "" Then
-                JKL += 1
+                LinhasEmBranco += 1
             Else
-                JKL = 0
+                LinhasEmBranco = 0
             End If
-            If JKL >= 3 Then Return
+            If LinhasEmBranco >= 3 Then Return
 
             FRMserv.DataGridView3.Rows.Add(Matriz(II, 1), Matriz(II, 2), Matriz(II, 3), Matriz(II, 4), Matriz(II, 5), Matriz(II, 6), Matriz(II, 7), Matriz(II, 8))
         Next
