@@ -11,27 +11,26 @@ Partial Module Module1
             Exit Sub
         End If
 
-        Dim axèx As String, Xregistro As String, Xelem As Integer, XcodEle As String
-        Dim Xprof As String, Xutil As String, Xtp As String, Xunit As String, XlarguraEle As String
-        Dim XprcEle As Single, XcoefEle As Single, Xind As Single, Xp As Single, XpComp As Single
-        Dim Tmp As Integer, Tmp1 As Integer, Nplan As Integer, Xc As Integer, cont As Integer
+        Dim Texto As String, Xregistro As String, Xelem As Integer
+        Dim Xtp As String
+        Dim XprcEle As Single, XcoefEle As Single, Xind As Single, XpComp As Single
+        Dim Tmp As Integer, Tmp1 As Integer, LinhaPlan As Integer, Xc As Integer
         ' Besides the rows of MatrizCompo, 22 rows hold the section titles, the blank rows, the tax,
         ' the price and the note.
         Dim XMatrizOrc(UBound(MatrizCompo) + 22, 8) As String
         Dim STam As Single
 
-        Dim fs As Object
-        axèx = Trim(FRMserv.TextBox1.Text)
-        If EhCodEmop(axèx) Then
+        Texto = Trim(FRMserv.TextBox1.Text)
+        If EhCodEmop(Texto) Then
             ' A 13-character code takes records from file number 3 through FileGet; a 12-character
             ' code uses EmopEle and an SCO code uses RioEle. An SCO match is tested last, so it
             ' wins over either EMOP type.
-            If Len(axèx) = 13 Then Xtp = "e" : AbreArquivosEmop13a()
-            If Len(axèx) = 12 Then Xtp = "E"
+            If Len(Texto) = 13 Then Xtp = "e" : AbreArquivosEmop13a()
+            If Len(Texto) = 12 Then Xtp = "E"
         End If
-        If EhCodSCO(axèx) = True Then Xtp = "F"
-        ' axèx is reused below for descriptions and units, so it starts empty.
-        axèx = ""
+        If EhCodSCO(Texto) = True Then Xtp = "F"
+        ' Texto is reused below for descriptions and units, so it starts empty.
+        Texto = ""
 
         ' Keeps one row; every later row is appended with Rows.Add.
         FRMserv.DataGridView3.RowCount = 1
@@ -49,18 +48,18 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(Tmp), 1, 1)) = "E" Then      ' se elemento EQUIPAMENTOS
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
-                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
+                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(EmopEle(Xelem), 7, 40))
                 ' The record is 310 characters: description in 25-274, price in 275-289, unit in
                 ' 290-299.
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
-                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : Texto = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(RioEle(Xelem), 11, 100))
                 ' Only descriptions longer than 2 characters are written, as capital then
                 ' lowercase; shorter ones leave column 2 empty.
-                If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
-                If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
-                If Xtp = "e" Then axèx = Trim(Mid(Xregistro, 290, 10))
-                If Xtp = "F" Then axèx = Trim(Mid(RioEle(Xelem), 111, 10))
-                XMatrizOrc(Xc, 3) = axèx
+                If Len(Texto) > 2 Then XMatrizOrc(Xc, 2) = Left(Texto, 1) & LCase((Right(Texto, Len(Texto) - 1)))
+                If Xtp = "E" Then Texto = Trim(Mid(EmopEle(Xelem), 47, 5))
+                If Xtp = "e" Then Texto = Trim(Mid(Xregistro, 290, 10))
+                If Xtp = "F" Then Texto = Trim(Mid(RioEle(Xelem), 111, 10))
+                XMatrizOrc(Xc, 3) = Texto
                 If Xtp = "E" Then XprcEle = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
                 If Xtp = "e" Then XprcEle = XVal(Trim(Mid(Xregistro, 275, 15)))
                 If Xtp = "F" Then XprcEle = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
@@ -86,14 +85,14 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(Tmp), 1, 1)) = "M" Then      ' se elemento materiais
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
-                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
-                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
-                If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
-                If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
-                If Xtp = "e" Then axèx = Trim(Mid(Xregistro, 290, 10))
-                If Xtp = "F" Then axèx = Trim(Mid(RioEle(Xelem), 111, 10))
-                XMatrizOrc(Xc, 3) = axèx
+                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(EmopEle(Xelem), 7, 40))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : Texto = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(RioEle(Xelem), 11, 100))
+                If Len(Texto) > 2 Then XMatrizOrc(Xc, 2) = Left(Texto, 1) & LCase((Right(Texto, Len(Texto) - 1)))
+                If Xtp = "E" Then Texto = Trim(Mid(EmopEle(Xelem), 47, 5))
+                If Xtp = "e" Then Texto = Trim(Mid(Xregistro, 290, 10))
+                If Xtp = "F" Then Texto = Trim(Mid(RioEle(Xelem), 111, 10))
+                XMatrizOrc(Xc, 3) = Texto
                 If Xtp = "E" Then XprcEle = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
                 If Xtp = "e" Then XprcEle = XVal(Trim(Mid(Xregistro, 275, 15)))
                 If Xtp = "F" Then XprcEle = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
@@ -116,14 +115,14 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(Tmp), 1, 1)) = "H" Then      ' se elemento MãodeObra
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
-                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
-                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
-                If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
-                If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
-                If Xtp = "e" Then axèx = Trim(Mid(Xregistro, 290, 10))
-                If Xtp = "F" Then axèx = Trim(Mid(RioEle(Xelem), 111, 10))
-                XMatrizOrc(Xc, 3) = axèx
+                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(EmopEle(Xelem), 7, 40))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : Texto = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(RioEle(Xelem), 11, 100))
+                If Len(Texto) > 2 Then XMatrizOrc(Xc, 2) = Left(Texto, 1) & LCase((Right(Texto, Len(Texto) - 1)))
+                If Xtp = "E" Then Texto = Trim(Mid(EmopEle(Xelem), 47, 5))
+                If Xtp = "e" Then Texto = Trim(Mid(Xregistro, 290, 10))
+                If Xtp = "F" Then Texto = Trim(Mid(RioEle(Xelem), 111, 10))
+                XMatrizOrc(Xc, 3) = Texto
                 If Xtp = "E" Then XprcEle = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
                 If Xtp = "e" Then XprcEle = XVal(Trim(Mid(Xregistro, 275, 15)))
                 If Xtp = "F" Then XprcEle = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
@@ -146,14 +145,14 @@ Partial Module Module1
             If Trim(Mid(MatrizCompo(Tmp), 1, 1)) = "R" Then      ' se elemento reutilizadas
                 Xc = Xc + 1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
-                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(EmopEle(Xelem), 7, 40))
-                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : axèx = Trim(Mid(Xregistro, 25, 250))
-                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : axèx = Trim(Mid(RioEle(Xelem), 11, 100))
-                If Len(axèx) > 2 Then XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Right(axèx, Len(axèx) - 1)))
-                If Xtp = "E" Then axèx = Trim(Mid(EmopEle(Xelem), 47, 5))
-                If Xtp = "e" Then axèx = Trim(Mid(Xregistro, 290, 10))
-                If Xtp = "F" Then axèx = Trim(Mid(RioEle(Xelem), 111, 10))
-                XMatrizOrc(Xc, 3) = axèx
+                If Xtp = "E" Then Xelem = AchaElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(EmopEle(Xelem), 7, 40))
+                If Xtp = "e" Then Xelem = AchaElemEmop13a(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Xregistro = Space(310) : FileGet(3, Xregistro, Xelem, True) : Texto = Trim(Mid(Xregistro, 25, 250))
+                If Xtp = "F" Then Xelem = AchaElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))) : Texto = Trim(Mid(RioEle(Xelem), 11, 100))
+                If Len(Texto) > 2 Then XMatrizOrc(Xc, 2) = Left(Texto, 1) & LCase((Right(Texto, Len(Texto) - 1)))
+                If Xtp = "E" Then Texto = Trim(Mid(EmopEle(Xelem), 47, 5))
+                If Xtp = "e" Then Texto = Trim(Mid(Xregistro, 290, 10))
+                If Xtp = "F" Then Texto = Trim(Mid(RioEle(Xelem), 111, 10))
+                XMatrizOrc(Xc, 3) = Texto
                 If Xtp = "E" Then XprcEle = XVal(AchaPrixElemEmop(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
                 If Xtp = "e" Then XprcEle = XVal(Trim(Mid(Xregistro, 275, 15)))
                 If Xtp = "F" Then XprcEle = XVal(AchaPrixElemSCO(Trim(Mid(MatrizCompo(Tmp), 2, 15))))
@@ -180,16 +179,16 @@ Partial Module Module1
                 XMatrizOrc(Xc, 1) = Trim(Mid(MatrizCompo(Tmp), 2, 15))
                 ' MatrizPlan layout: code in 17-31, description in 32-931, unit in 932-941, price
                 ' in 942-956, coefficient in 957-971. Row 1 is not searched.
-                For Nplan = 2 To UBound(MatrizPlan)
-                    If Not Trim(MatrizPlan(Nplan)) = "" Then
+                For LinhaPlan = 2 To UBound(MatrizPlan)
+                    If Not Trim(MatrizPlan(LinhaPlan)) = "" Then
                         ' Every matching MatrizPlan row adds to the total. The grid row keeps the
                         ' values of the last match.
-                        If Trim(Mid(MatrizPlan(Nplan), 17, 15)) = Trim(Mid(MatrizCompo(Tmp), 2, 15)) Then
-                            axèx = Trim(Mid(MatrizPlan(Nplan), 32, 900))
-                            XMatrizOrc(Xc, 2) = Left(axèx, 1) & LCase((Mid(axèx, 2)))
-                            axèx = Trim(Mid(MatrizPlan(Nplan), 932, 10))
-                            XMatrizOrc(Xc, 3) = axèx
-                            XprcEle = XVal(Trim(Mid(MatrizPlan(Nplan), 942, 15)))
+                        If Trim(Mid(MatrizPlan(LinhaPlan), 17, 15)) = Trim(Mid(MatrizCompo(Tmp), 2, 15)) Then
+                            Texto = Trim(Mid(MatrizPlan(LinhaPlan), 32, 900))
+                            XMatrizOrc(Xc, 2) = Left(Texto, 1) & LCase((Mid(Texto, 2)))
+                            Texto = Trim(Mid(MatrizPlan(LinhaPlan), 932, 10))
+                            XMatrizOrc(Xc, 3) = Texto
+                            XprcEle = XVal(Trim(Mid(MatrizPlan(LinhaPlan), 942, 15)))
                             XMatrizOrc(Xc, 4) = Format(XprcEle, "###0.0000")
                             XprcEle = XVal(Trim(Mid(MatrizCompo(Tmp), 17, 17)))
                             XMatrizOrc(Xc, 5) = Format(XprcEle, "###0.00000000")
@@ -197,7 +196,7 @@ Partial Module Module1
                             ' MatrizPlan coefficient from column 7.
                             XprcEle = 0
                             XMatrizOrc(Xc, 6) = Format(XprcEle, "###0.00")
-                            XprcEle = XVal(Trim(Mid(MatrizPlan(Nplan), 957, 15)))
+                            XprcEle = XVal(Trim(Mid(MatrizPlan(LinhaPlan), 957, 15)))
                             XMatrizOrc(Xc, 7) = Format(XprcEle, "###0.00000000")
                             ' The cost uses the price after it was formatted to 4 decimals and
                             ' read back.
@@ -207,7 +206,7 @@ Partial Module Module1
                             XpComp = XpComp + STam
                         End If
                     End If
-                Next Nplan
+                Next LinhaPlan
             End If
         Next Tmp
         ' totaliza custo composição
@@ -242,20 +241,20 @@ Partial Module Module1
         XMatrizOrc(Xc, 7) = "COMPOSTO"
         XMatrizOrc(Xc, 8) = Format(XpComp, "###0.00")
         Xc = Xc + 2
-        axèx = ""
+        Texto = ""
         For Tmp = 1 To UBound(MatrizCompo)
             If MatrizCompo(Tmp) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
             ' Codes of "V" elements are joined with two spaces for the note row.
             If Trim(Mid(MatrizCompo(Tmp), 1, 1)) = "V" Then
-                axèx = axèx & Trim(Mid(MatrizCompo(Tmp), 2, 15)) & "  "
+                Texto = Texto & Trim(Mid(MatrizCompo(Tmp), 2, 15)) & "  "
             End If
         Next Tmp
         ' The note rows are written only when at least one "V" element exists.
-        If axèx = "" Then
+        If Texto = "" Then
         Else
             XMatrizOrc(Xc, 1) = "Obs :"
             XMatrizOrc(Xc, 2) = "Quantidades corrigidas devido a eventuais "
-            XMatrizOrc(Xc + 1, 2) = axèx
+            XMatrizOrc(Xc + 1, 2) = Texto
         End If
 
         For Tmp = 1 To UBound(XMatrizOrc)
