@@ -11,39 +11,38 @@ Partial Module Module1
             End If
         End If
 
-        Dim NomeRioMes As String
-        Dim A3 As String
-        Dim A4 As String
-        Dim Ind As Integer
+        Dim LinhaSessao As String
+        Dim Posicao As String
+        Dim ArqSessao As String
 
-        A4 = Diretorio & "\" & "lastsession.dcx"
+        ArqSessao = Diretorio & "\" & "lastsession.dcx"
         ' The session line is the system letter, the three month bases, then RE, RF and RS each
         ' zero-padded to 5 digits, so RE=42 gives "00042". A position above 99999 makes the line
         ' longer.
-        NomeRioMes = Sistema & MesbaseE & MesbaseF & MesbaseS
-        A3 = Trim(Str(RE))
-        Do While Len(A3) < 5
-            A3 = "0" & A3
+        LinhaSessao = Sistema & MesbaseE & MesbaseF & MesbaseS
+        Posicao = Trim(Str(RE))
+        Do While Len(Posicao) < 5
+            Posicao = "0" & Posicao
         Loop
-        NomeRioMes = NomeRioMes & A3
-        A3 = Trim(Str(RF))
-        Do While Len(A3) < 5
-            A3 = "0" & A3
+        LinhaSessao = LinhaSessao & Posicao
+        Posicao = Trim(Str(RF))
+        Do While Len(Posicao) < 5
+            Posicao = "0" & Posicao
         Loop
-        NomeRioMes = NomeRioMes & A3
-        A3 = Trim(Str(RS))
-        Do While Len(A3) < 5
-            A3 = "0" & A3
+        LinhaSessao = LinhaSessao & Posicao
+        Posicao = Trim(Str(RS))
+        Do While Len(Posicao) < 5
+            Posicao = "0" & Posicao
         Loop
-        NomeRioMes = NomeRioMes & A3
+        LinhaSessao = LinhaSessao & Posicao
 
-        If Dir(A4, FileAttribute.Normal) <> "" Then Kill(A4)
+        If Dir(ArqSessao, FileAttribute.Normal) <> "" Then Kill(ArqSessao)
 
         ' Frees file number 1, which may still be open from the EMOP file reader, before reusing
         ' it.
         FileClose(1)
-        FileOpen(1, Diretorio & "\" & "lastsession.dcx", OpenMode.Output)
-        PrintLine(1, NomeRioMes)
+        FileOpen(1, ArqSessao, OpenMode.Output)
+        PrintLine(1, LinhaSessao)
         FileClose(1)
         End
 
@@ -262,7 +261,6 @@ Partial Module Module1
     Function AchaRS(ByVal c) As Integer
         Dim Ind As Integer
         Dim H As Integer
-        Dim FF As Integer
         Dim Inf As Integer
         Dim Sup As Integer
         c = Trim(c)
@@ -313,7 +311,6 @@ Partial Module Module1
     Function AchaRF(ByVal c) As Integer
         Dim Ind As Integer
         Dim H As Integer
-        Dim FF As Integer
         Dim Inf As Integer
         Dim Sup As Integer
         ' Mesmo que o código de projeto venha com 13 digitos, faz a redução a 10
