@@ -4,9 +4,9 @@ Partial Module Module1
 
         FRMserv.DataGridView1.RowCount = 1
 
-        Dim mues As String
+        Dim Registro As String
         Dim matriz(,) As Object
-        Dim matZz(,) As Object
+        Dim matEm13(,) As Object
         Dim matEm(,) As Object
         Dim matSi(,) As Object
         Dim conta As Int32
@@ -65,7 +65,7 @@ Partial Module Module1
         If Sistema = "e" Then
 
 
-            ReDim matZz(LOF(1) / 350, 4)
+            ReDim matEm13(LOF(1) / 350, 4)
 
             For cont = RE - 1 To RE + 13
                 If cont <= 0 Then cont = 1
@@ -73,18 +73,18 @@ Partial Module Module1
 
                 If conta > LOF(1) / 350 Then Exit For
 
-                mues = Space(350)
+                Registro = Space(350)
                 ' Reads record number cont from file 1 as a fixed-length 350-character string;
                 ' LOF(1)/350 is the record count, e.g. 35000 bytes give 100.
-                FileGet(1, mues, cont, True)
+                FileGet(1, Registro, cont, True)
 
-                matZz(conta - RE, 1) = Trim(Mid(mues, 2, 13))
-                matZz(conta - RE, 2) = Trim(Mid(mues, 15, 250))
-                matZz(conta - RE, 3) = Trim(Mid(mues, 265, 10))
-                matZz(conta - RE, 4) = Trim(Mid(mues, 276, 15))
+                matEm13(conta - RE, 1) = Trim(Mid(Registro, 2, 13))
+                matEm13(conta - RE, 2) = Trim(Mid(Registro, 15, 250))
+                matEm13(conta - RE, 3) = Trim(Mid(Registro, 265, 10))
+                matEm13(conta - RE, 4) = Trim(Mid(Registro, 276, 15))
 
 
-                FRMserv.DataGridView1.Rows.Add(matZz(conta - RE, 1), matZz(conta - RE, 2), matZz(conta - RE, 3), matZz(conta - RE, 4))
+                FRMserv.DataGridView1.Rows.Add(matEm13(conta - RE, 1), matEm13(conta - RE, 2), matEm13(conta - RE, 3), matEm13(conta - RE, 4))
             Next
             FRMserv.TextBox9.Text = "preços " + Mid(MesbaseE, 1, 2) + "/" + Mid(MesbaseE, 3, 2)
             FRMserv.VScrollBar2.Maximum = LOF(1) / 350
@@ -126,9 +126,9 @@ Partial Module Module1
         ' After a cell change the grid is not refilled; only Recalc is set back to True.
         If MudouCelula Then GoTo fimplan
 
-        Dim a0, a1, a2, a3, a4 As String
-        Dim a5 As String
-        Dim a6 As String
+        Dim NumItem, Cod, Descricao, PrecoUnit, Quant As String
+        Dim Unid As String
+        Dim TotalItem As String
 
         Dim stiloNEG As Object
         stiloNEG = New DataGridViewCellStyle
@@ -164,49 +164,49 @@ Partial Module Module1
         FRMserv.TextBox17.Text = Mid(MatrizPlan(1), 987, 2) + "/" + Mid(MatrizPlan(1), 989, 2)
 
 
-        Dim valtotal, percant As Decimal
+        Dim valtotal, PercBDI As Decimal
 
 
         For Nplan = 2 To UBound(MatrizPlan)
             ' Records after the first blank one are neither shown nor totalled.
-            If Trim(MatrizPlan(Nplan)) = "" Then GoTo affff
+            If Trim(MatrizPlan(Nplan)) = "" Then GoTo FimItens
 
-            a0 = Mid(MatrizPlan(Nplan), 2, 15)
-            If a0 = "" Then a0 = "0"
-            a1 = Trim(Mid(MatrizPlan(Nplan), 17, 15))
-            a2 = Trim(Mid(MatrizPlan(Nplan), 32, 900))
-            a5 = Trim(Mid(MatrizPlan(Nplan), 932, 10))
-            a3 = Trim(Mid(MatrizPlan(Nplan), 942, 15))
+            NumItem = Mid(MatrizPlan(Nplan), 2, 15)
+            If NumItem = "" Then NumItem = "0"
+            Cod = Trim(Mid(MatrizPlan(Nplan), 17, 15))
+            Descricao = Trim(Mid(MatrizPlan(Nplan), 32, 900))
+            Unid = Trim(Mid(MatrizPlan(Nplan), 932, 10))
+            PrecoUnit = Trim(Mid(MatrizPlan(Nplan), 942, 15))
             ' A zero value is blanked inside MatrizPlan itself, not only in the grid, so the
             ' stored record changes too.
-            If XVal(a3) = 0 Then Mid(MatrizPlan(Nplan), 942, 15) = Space(15)
-            a3 = Trim(Mid(MatrizPlan(Nplan), 942, 15))
-            If XVal(a3) <> 0 Then a3 = Format(XVal(a3), "##0.00")
-            a4 = Trim(Mid(MatrizPlan(Nplan), 957, 15))
-            If XVal(a4) = 0 Then Mid(MatrizPlan(Nplan), 957, 15) = Space(15)
-            a4 = Trim(Mid(MatrizPlan(Nplan), 957, 15))
-            If Trim(a4) <> "" Then a4 = Format(XVal(a4), "##0.00")
+            If XVal(PrecoUnit) = 0 Then Mid(MatrizPlan(Nplan), 942, 15) = Space(15)
+            PrecoUnit = Trim(Mid(MatrizPlan(Nplan), 942, 15))
+            If XVal(PrecoUnit) <> 0 Then PrecoUnit = Format(XVal(PrecoUnit), "##0.00")
+            Quant = Trim(Mid(MatrizPlan(Nplan), 957, 15))
+            If XVal(Quant) = 0 Then Mid(MatrizPlan(Nplan), 957, 15) = Space(15)
+            Quant = Trim(Mid(MatrizPlan(Nplan), 957, 15))
+            If Trim(Quant) <> "" Then Quant = Format(XVal(Quant), "##0.00")
 
             ' Format writes the regional decimal separator; commas become points before the grid
             ' and XVal get the values.
-            a4 = PontoInvezDeVirgula(a4)
-            a3 = PontoInvezDeVirgula(a3)
+            Quant = PontoInvezDeVirgula(Quant)
+            PrecoUnit = PontoInvezDeVirgula(PrecoUnit)
 
             Dim valitem As Decimal
 
-            valitem = CDec(XVal(a4)) * CDec(XVal(a3))
+            valitem = CDec(XVal(Quant)) * CDec(XVal(PrecoUnit))
 
             ' Truncates to cents rather than rounding, e.g. 2.5 × 3.99 = 9.975 gives 9.97;
             ' valtotal sums these truncated amounts.
             valitem = Int(valitem * 100) / 100
             valtotal += valitem
 
-            If valitem <> 0 Then a6 = Format(valitem, "##0.00")
+            If valitem <> 0 Then TotalItem = Format(valitem, "##0.00")
             ' If either value is blank, the line total is blank.
-            If a3 = "" Or a4 = "" Then a6 = ""
+            If PrecoUnit = "" Or Quant = "" Then TotalItem = ""
 
 
-            FRMserv.DataGridView4.Rows.Add(a0, a1, a2, a5, a3, a4, a6)
+            FRMserv.DataGridView4.Rows.Add(NumItem, Cod, Descricao, Unid, PrecoUnit, Quant, TotalItem)
 
             If Mid(MatrizPlan(Nplan), 972, 1) = "*" Then
                 ' Nplan - 2 matches the row just added only because rows start at Nplan 2 and the
@@ -219,30 +219,30 @@ Partial Module Module1
 
         Next
 
-affff:
+FimItens:
 
 
         ' linha de fechamento do orzamento neste sistema
 
-        a0 = " "
-        a1 = " "
-        a2 = " "
-        a5 = " "
-        a3 = " "
-        a4 = " "
-        a6 = " "
+        NumItem = " "
+        Cod = " "
+        Descricao = " "
+        Unid = " "
+        PrecoUnit = " "
+        Quant = " "
+        TotalItem = " "
 
-        FRMserv.DataGridView4.Rows.Add(a0, a1, a2, a5, a3, a4, a6)
+        FRMserv.DataGridView4.Rows.Add(NumItem, Cod, Descricao, Unid, PrecoUnit, Quant, TotalItem)
 
 
         FRMserv.TextBox18.Text = Format(valtotal, "##0.00")
 
 
-        percant = XVal(FRMserv.Label4.Text)
+        PercBDI = XVal(FRMserv.Label4.Text)
 
         ' The surcharge is applied once to the summed subtotal, e.g. 1000.00 with 10 gives
         ' 1100.00.
-        valtotal = valtotal * (1 + percant / 100)
+        valtotal = valtotal * (1 + PercBDI / 100)
 
         FRMserv.TextBox20.Text = Format(valtotal, "##0.00")
 

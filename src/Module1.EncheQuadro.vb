@@ -46,7 +46,6 @@ Partial Module Module1
     Sub EncheQuadroEmop(ByVal K)
         Dim VettInter As String
         Dim ValorSer As Single
-        Dim i As Integer
         If K = 0 Then K = 1
         ' EmopSER is used from index 1: K of 0 becomes 1, and K above the upper bound becomes the
         ' last entry.
@@ -142,8 +141,8 @@ Partial Module Module1
     End Sub
     Sub EncheMatrizPlan()
         Dim i As Integer
-        Dim Mestrab, cod1, cod2, um, codins, nvl As String
-        Dim vetinter As String
+        Dim NumItem, Cod, Descricao, Quant, PrecoUnit, Unid As String
+        Dim MesbasePlan As String
         Dim cont1 As Integer
         ' Every slot from 1 to the upper bound is reset to 990 spaces, so stale rows from an
         ' earlier build are blanked; index 0 is not used.
@@ -160,18 +159,17 @@ Partial Module Module1
         Mid(MatrizPlan(1), 981, 6) = FRMserv.Label4.Text
         ' Characters 1-2 and 4-5 of TextBox17 are joined into a 4-character value, skipping the
         ' separator.
-        vetinter = FRMserv.TextBox17.Text
-        vetinter = Mid(vetinter, 1, 2) & Mid(vetinter, 4, 2)
-        Mid(MatrizPlan(1), 987, 4) = vetinter
-        vetinter = ""
+        MesbasePlan = FRMserv.TextBox17.Text
+        MesbasePlan = Mid(MesbasePlan, 1, 2) & Mid(MesbasePlan, 4, 2)
+        Mid(MatrizPlan(1), 987, 4) = MesbasePlan
         Do
             For cont1 = 0 To 6
-                If cont1 = 0 Then Mestrab = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
-                If cont1 = 1 Then cod1 = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
-                If cont1 = 2 Then cod2 = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
-                If cont1 = 3 Then nvl = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
-                If cont1 = 4 Then codins = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
-                If cont1 = 5 Then um = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 0 Then NumItem = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 1 Then Cod = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 2 Then Descricao = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 3 Then Unid = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 4 Then PrecoUnit = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
+                If cont1 = 5 Then Quant = FRMserv.DataGridView4.Rows(i).Cells(cont1).Value
             Next
             Nplan += 1
             ' The array grows one slot at a time once the rows outnumber the slots reset above.
@@ -179,12 +177,12 @@ Partial Module Module1
             MatrizPlan(Nplan) = Space(990)
             ' The Mid statement writes at most the field width, so longer cell values are cut
             ' short and shorter ones leave trailing spaces.
-            Mid(MatrizPlan(Nplan), 2, 15) = Mestrab
-            Mid(MatrizPlan(Nplan), 17, 15) = cod1
-            Mid(MatrizPlan(Nplan), 32, 900) = cod2
-            Mid(MatrizPlan(Nplan), 932, 10) = nvl
-            Mid(MatrizPlan(Nplan), 942, 15) = codins
-            Mid(MatrizPlan(Nplan), 957, 15) = um
+            Mid(MatrizPlan(Nplan), 2, 15) = NumItem
+            Mid(MatrizPlan(Nplan), 17, 15) = Cod
+            Mid(MatrizPlan(Nplan), 32, 900) = Descricao
+            Mid(MatrizPlan(Nplan), 932, 10) = Unid
+            Mid(MatrizPlan(Nplan), 942, 15) = PrecoUnit
+            Mid(MatrizPlan(Nplan), 957, 15) = Quant
             i = i + 1
             ' The body runs at least once, and the grid must hold a row after the last filled one,
             ' because that row's cell 1 is read to end the loop.
