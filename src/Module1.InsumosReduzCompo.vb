@@ -121,17 +121,17 @@ Partial Module Module1
     ''' </summary>
     Public Sub ReduzCompo(ByVal CR As Object, ByVal codServ As Object)
 
-        Dim derp() As String
+        Dim CompoSalva() As String
         Dim TipoEle As String
         Dim CodigoCompleto As String
         Dim Consumo As String
         Dim i As Integer
         Dim j As Integer
-        Dim k As Single
+        Dim Qtd As Single
 
         ' Indexes 1 to 1000 are used. The string of twenty Z's marks free or deleted rows and the
         ' end of the list; the sorts move these rows to the end.
-        ReDim derp(1000)
+        ReDim CompoSalva(1000)
 
         codServ = Trim(codServ)
         ' A 10-character code is converted to the form that EhCodSCO and EncheMatrizCompoSCO work
@@ -162,8 +162,8 @@ Partial Module Module1
         ' Saves the current composition before MatrizCompo is reloaded. CR's consumption is its
         ' row's coefficient (columns 17 to 33) with the row's loss % (columns 34 to 50).
         For j = 1 To 1000
-            derp(j) = MatrizCompo(j)
-            If Trim((Mid(derp(j), 2, 15))) = CR Then Consumo = Str(XVal(Mid(derp(j), 17, 17)) * (1 + XVal(Mid(derp(j), 34, 17)) / 100))
+            CompoSalva(j) = MatrizCompo(j)
+            If Trim((Mid(CompoSalva(j), 2, 15))) = CR Then Consumo = Str(XVal(Mid(CompoSalva(j), 17, 17)) * (1 + XVal(Mid(CompoSalva(j), 34, 17)) / 100))
         Next
 
 
@@ -174,33 +174,31 @@ Partial Module Module1
         For j = 1 To 1000
             If MatrizCompo(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
             ' Scales each loaded quantity by CR's consumption. For example, 0.5 × 4 gives 2.
-            k = XVal(Consumo) * XVal(Mid(MatrizCompo(j), 17, 17))
+            Qtd = XVal(Consumo) * XVal(Mid(MatrizCompo(j), 17, 17))
             ' The Mid$ statement writes over text in place, so the field is blanked first.
             ' Otherwise a shorter number would leave old digits behind.
             Mid$(MatrizCompo(j), 17, 17) = Space(17)
-            Mid$(MatrizCompo(j), 17, 17) = Trim(Str(k))
+            Mid$(MatrizCompo(j), 17, 17) = Trim(Str(Qtd))
         Next
 
-        k = 0
-
         For j = 1 To 1000
-            If derp(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
-            If Trim((Mid(derp(j), 2, 15))) = CR Then
+            If CompoSalva(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
+            If Trim((Mid(CompoSalva(j), 2, 15))) = CR Then
                 ' Only the first row for CR is removed. Marking it as free sends it to the end
                 ' when sorted.
-                derp(j) = "ZZZZZZZZZZZZZZZZZZZZ"
+                CompoSalva(j) = "ZZZZZZZZZZZZZZZZZZZZ"
                 Exit For
             End If
         Next
 
-        Array.Sort(derp)
+        Array.Sort(CompoSalva)
         i = 0
         ' Each free row of MatrizCompo takes the next saved row until the saved rows run out.
         For j = 1 To 1000
             If MatrizCompo(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then
                 i = i + 1
-                If derp(i) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
-                MatrizCompo(j) = derp(i)
+                If CompoSalva(i) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
+                MatrizCompo(j) = CompoSalva(i)
             End If
         Next
 
@@ -208,29 +206,29 @@ Partial Module Module1
         Array.Sort(MatrizCompo)
 
 
-        Dim ccr As String
-        Dim consco As Single
-        Dim vll As Single
-        Dim pc As Single
+        Dim CodEle As String
+        Dim QtdTotal As Single
+        Dim Perda As Single
+        Dim QtdRepetida As Single
         For j = 1 To 1000
             If MatrizCompo(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
-            ccr = Trim(Mid(MatrizCompo(j), 2, 15))
-            consco = XVal(Mid(MatrizCompo(j), 17, 17))
-            vll = XVal(Mid(MatrizCompo(j), 34, 17))
+            CodEle = Trim(Mid(MatrizCompo(j), 2, 15))
+            QtdTotal = XVal(Mid(MatrizCompo(j), 17, 17))
+            Perda = XVal(Mid(MatrizCompo(j), 34, 17))
             ' Adds the waste percentage from columns 34 to 50 to the quantity. For example, 2 with
             ' 10 becomes 2.2.
-            consco = consco * (1 + vll / 100)
+            QtdTotal = QtdTotal * (1 + Perda / 100)
             i = j
-            pc = 0
+            QtdRepetida = 0
             Do
                 i = i + 1
                 If MatrizCompo(i) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit Do
                 ' Only the first later row with the same code is merged. It is marked with "*" so
                 ' it can be dropped below.
-                If Trim((Mid(MatrizCompo(i), 2, 15))) = ccr Then
-                    pc = XVal(Mid(MatrizCompo(i), 17, 17))
-                    vll = XVal(Mid(MatrizCompo(i), 34, 17))
-                    pc = pc * (1 + vll / 100)
+                If Trim((Mid(MatrizCompo(i), 2, 15))) = CodEle Then
+                    QtdRepetida = XVal(Mid(MatrizCompo(i), 17, 17))
+                    Perda = XVal(Mid(MatrizCompo(i), 34, 17))
+                    QtdRepetida = QtdRepetida * (1 + Perda / 100)
                     Mid$(MatrizCompo(i), 1, 1) = "*"
                     Exit Do
                 End If
@@ -240,9 +238,9 @@ Partial Module Module1
             ' duplicate was found. The waste is cleared because it is now included in the
             ' quantity, and the quantity field is blanked first, as above.
             If MatrizCompo(i) = "ZZZZZZZZZZZZZZZZZZZZ" = False Then
-                consco = consco + pc
+                QtdTotal = QtdTotal + QtdRepetida
                 Mid$(MatrizCompo(j), 17, 17) = Space(17)
-                Mid$(MatrizCompo(j), 17, 17) = Trim(Str(consco))
+                Mid$(MatrizCompo(j), 17, 17) = Trim(Str(QtdTotal))
                 Mid$(MatrizCompo(j), 34, 17) = Space(17)
             End If
         Next
@@ -259,10 +257,10 @@ Partial Module Module1
         ' the shortened form is used for the price lookup.
         CodigoCompleto = Trim(FRMserv.TextBox14.Text)
         If EhCodSCO(CodigoCompleto) = True Then CodigoCompleto = ReduzCodSCO(CodigoCompleto)
-        Dim pusc As String
-        pusc = AchaPrixServ(CodigoCompleto)
-        If TipoEle = "E" Or TipoEle = "F" Then EncheGridCompo(pusc)
-        If TipoEle = "e" Then EncheGridCompo13a(pusc)
+        Dim PrecoAdotado As String
+        PrecoAdotado = AchaPrixServ(CodigoCompleto)
+        If TipoEle = "E" Or TipoEle = "F" Then EncheGridCompo(PrecoAdotado)
+        If TipoEle = "e" Then EncheGridCompo13a(PrecoAdotado)
 
 
     End Sub
