@@ -8,7 +8,7 @@ Partial Module Module1
         Dim p As Integer
         Dim contad As Integer, SalvaNumReg As Integer
         Dim NumReg As Long
-        Dim ParadaAux As Integer
+        Dim p_inicio As Integer
 
  ' MesbaseE is month then two-digit year; swapping gives year then month so months compare as
  ' numbers, e.g. "0812" becomes 1208.
@@ -16,9 +16,9 @@ Partial Module Module1
  ' From 1208 on, elements are scanned one by one in file 3, which must already be open with
  ' 310-byte records. The code is in columns 2-11 and the price in 275-289.
  If SalvaNumReg >= 1208 Then
-    AchouPrice = False : ParadaAux = 1
+    AchouPrice = False : p_inicio = 1
     NumReg = LOF(3) / 310
-    For p = ParadaAux To NumReg
+    For p = p_inicio To NumReg
       c1 = Space(310)
       FileGet(3, c1, p, True)
       If Trim$(Mid$(c1, 2, 10)) = c Then
@@ -31,15 +31,13 @@ Partial Module Module1
      AchaPrixElemEmop = "n/enc"
     End If
  Else
-    SalvaNumReg = 0
-    c1 = ""
     compemop = Diretorio & "\EMEL" & MesbaseE & ".DCX"
     FileClose(10)
     FileOpen(10, compemop, OpenMode.Random, OpenAccess.Default, , 30)
     NumReg = LOF(10) / 30
-    ParadaAux = 1
+    p_inicio = 1
     c1 = Space(30)
-    FileGet(10, c1, ParadaAux, True)
+    FileGet(10, c1, p_inicio, True)
     If Mid(c1, 2, 5) = c Then
       AchaPrixElemEmop = Trim$(Mid$(c1, 7, 22))
       FileClose(10)
@@ -55,19 +53,19 @@ Partial Module Module1
       Do
        ' Assigning the quotient to an Integer rounds half to even, so (1+4)/2 gives 2 but (1+6)/2
        ' gives 4.
-       SalvaNumReg = (ParadaAux + NumReg) / 2
+       SalvaNumReg = (p_inicio + NumReg) / 2
        FileGet(10, c1, SalvaNumReg, True)
        If Mid$(c1, 2, 5) = c Then
         Exit Do
        ElseIf Mid$(c1, 2, 5) > c Then
         NumReg = SalvaNumReg
        ElseIf Mid(c1, 2, 5) < c Then
-        ParadaAux = SalvaNumReg
+        p_inicio = SalvaNumReg
        End If
        ' Once the bounds are within one record they stop moving. Four further misses end the
        ' search as not found. A match exits before the counter grows, so contad = 4 always means
        ' no match.
-       If NumReg - ParadaAux < 2 Then
+       If NumReg - p_inicio < 2 Then
         contad = contad + 1
         If contad = 4 Then Exit Do
        End If
@@ -283,8 +281,7 @@ Dim SalvaNumReg As Integer
 End Function
 
 Function EhCodEmop(C As Object) As Boolean
-' C is ByRef, so the caller's value is trimmed too. Example of a valid 12-character code:
-' "12.345.678-9".
+' Example of a valid 12-character code: "12.345.678-9".
 C = Trim$(C)
 EhCodEmop = False
 If Len(C) < 12 Then                                          'codigo abaixo de 12 dígitos? : Não é código válido
@@ -299,8 +296,7 @@ End If
 End Function
 
 Function EhCodSCO(c)
-     ' c is ByRef and is trimmed in place. Val of letters is also 0, so "AB 12.34.5678" passes as
-     ' well as "00 12.34.5678".
+     ' Val of letters is also 0, so "AB 12.34.5678" passes as well as "00 12.34.5678".
      c = Trim$(c)
      EhCodSCO = False
  If Len(c) <> 13 Then
@@ -314,14 +310,14 @@ Function EhCodSCO(c)
 End Function
 
 Function EhCodSINAPI(c) 'Rev. 4.0.0 (04/03/2011)
- Dim XX As Integer
+ Dim Pos As Integer
      c = Trim$(c)
      EhCodSINAPI = False
  ' This rejects empty text and all-zero codes such as "000".
  If Val(c) = 0 Then Exit Function               '1o controle: Não numérico. Não é código SINAPI
  
- For XX = 1 To Len(c)                           '2o controle: Há algum caractere não numérico no código informado? Não é código SINAPI
-    If Asc(Mid$(c, XX, 1)) < 48 Or Asc(Mid$(c, XX, 1)) > 57 Then
+ For Pos = 1 To Len(c)                           '2o controle: Há algum caractere não numérico no código informado? Não é código SINAPI
+    If Asc(Mid$(c, Pos, 1)) < 48 Or Asc(Mid$(c, Pos, 1)) > 57 Then
        Exit Function
     End If
  Next

@@ -7,24 +7,24 @@ Partial Module Module1
     Public Sub CarregaSCO()
 
 
-        Dim RioserSCO, Riorei, RioEleSCO, RioPrixElX, RioPrixServX, RioComSCO, AuxSer As String
+        Dim RioserSCO, RioReuSCO, RioEleSCO, RioPrixElX, RioComSCO, AuxSer As String
 
         'carregar partes naõ coincidentes
 
         RioserSCO = Diretorio + "\rioser" + MesbaseF + ".dcx"
         AuxSer = Diretorio + "\rioser" + MesbaseF + ".aux"
         RioEleSCO = Diretorio + "\rioele" + MesbaseF + ".dcx"
-        Riorei = Diretorio + "\rioreu" + MesbaseF + ".dcx"
+        RioReuSCO = Diretorio + "\rioreu" + MesbaseF + ".dcx"
 
-        Dim serviços, eleme, tp, cabeçalhos As String
+        Dim serviços, msg, tp As String
         ' Only these three files are checked. If any is missing, no table is rebuilt and each
         ' keeps its earlier contents.
         If Dir(AuxSer, FileAttribute.Normal) = "" Or _
         Dir(RioEleSCO, FileAttribute.Normal) = "" Or _
-        Dir(Riorei, FileAttribute.Normal) = "" Then
-            eleme = "Arquivos do mês " + Mid(MesbaseF, 1, 2) + "/" + Mid(MesbaseF, 3, 2) + " estão faltando ou corrompidos"
-            eleme = eleme + Ch + "Impossivel prosseguir"
-            MsgBox(eleme, MsgBoxStyle.Critical, "muda mês base")
+        Dir(RioReuSCO, FileAttribute.Normal) = "" Then
+            msg = "Arquivos do mês " + Mid(MesbaseF, 1, 2) + "/" + Mid(MesbaseF, 3, 2) + " estão faltando ou corrompidos"
+            msg = msg + Ch + "Impossivel prosseguir"
+            MsgBox(msg, MsgBoxStyle.Critical, "muda mês base")
             Exit Sub
         Else
             '1-SERVIÇOS, cuja primeira linha correspondente ao Cabeçalho e tem mais de uma linha
@@ -78,12 +78,12 @@ Partial Module Module1
 
             'monto um arquivo unico que depois carregao RioEle
             RioEleSCO = Diretorio + "\rioele" + MesbaseF + ".dcx"
-            Riorei = Diretorio + "\rioreu" + MesbaseF + ".dcx"
+            RioReuSCO = Diretorio + "\rioreu" + MesbaseF + ".dcx"
 
             FileClose(1)
             FileOpen(1, RioEleSCO, OpenMode.Random, , , 120)
             FileClose(2)
-            FileOpen(2, Riorei, OpenMode.Random, , , 130)
+            FileOpen(2, RioReuSCO, OpenMode.Random, , , 130)
             a = Space(120)
             c1 = (LOF(1) / 120)
             ReDim RioEle(c1)

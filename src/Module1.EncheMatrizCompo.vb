@@ -4,7 +4,7 @@ Partial Module Module1
 
     Sub EncheMatrizCompoSCO(ByVal c)
         Dim linhaw As String, TipoElemF As String
-        Dim TipoComp As String, Soma As String, ELE As String, SomaEve As String, cate As String
+        Dim CodComp As String, Quant As String, Categ As String, AlvoEve As String, cate As String
         Dim Ini As Integer, fim As Integer, contq As Integer
         Dim i As Integer, b As Integer, B2 As Integer
         Dim EVEn() As Object
@@ -61,9 +61,9 @@ Partial Module Module1
             ' An item's components are consecutive rows sharing the 10-character code. The first
             ' different code or the table end stops the copy.
             If Mid(linhaw, 2, 10) <> c Then Exit Do
-            TipoComp = Trim(Mid(linhaw, 18, 9))
-            Soma = Trim(Mid(linhaw, 27, 15))
-            ELE = Trim(Mid(linhaw, 42, 6))
+            CodComp = Trim(Mid(linhaw, 18, 9))
+            Quant = Trim(Mid(linhaw, 27, 15))
+            Categ = Trim(Mid(linhaw, 42, 6))
             ' The array grows by one before contq is incremented, so MatrizCompo(contq) always
             ' exists.
             If contq >= UBound(MatrizCompo) Then
@@ -80,9 +80,9 @@ Partial Module Module1
             ' and 34-50 the category.
             MatrizCompo(contq) = Space(100)
             Mid(MatrizCompo(contq), 1, 1) = TipoElemF
-            Mid(MatrizCompo(contq), 2, 15) = TipoComp
-            Mid(MatrizCompo(contq), 17, 17) = Soma
-            Mid(MatrizCompo(contq), 34, 17) = ELE
+            Mid(MatrizCompo(contq), 2, 15) = CodComp
+            Mid(MatrizCompo(contq), 17, 17) = Quant
+            Mid(MatrizCompo(contq), 34, 17) = Categ
             i = i + 1
             If i > UBound(RioCom) Then Exit Do
         Loop
@@ -129,12 +129,12 @@ Partial Module Module1
                     ' with 0005. Every MO row gets 0003 from slot 1, then MOD000350 gets 0005 from
                     ' slot 2.
                     For b = 1 To 30
-                        SomaEve = Trim(Mid(EVEn(b), 19, 9))
+                        AlvoEve = Trim(Mid(EVEn(b), 19, 9))
                         cate = Mid(EVEn(b), 14, 4)
                         For B2 = 1 To UBound(MatrizCompo)
-                            If SomaEve = Trim(Mid(MatrizCompo(B2), 2, 15)) Then Mid(MatrizCompo(B2), 34, 4) = cate
-                            If SomaEve = "H" And Trim(Mid(MatrizCompo(B2), 2, 2)) = "MO" Then Mid(MatrizCompo(B2), 34, 4) = cate
-                            If SomaEve = "P" And Trim(Mid(MatrizCompo(B2), 2, 9)) = "MOD000350" Then Mid(MatrizCompo(B2), 34, 4) = cate
+                            If AlvoEve = Trim(Mid(MatrizCompo(B2), 2, 15)) Then Mid(MatrizCompo(B2), 34, 4) = cate
+                            If AlvoEve = "H" And Trim(Mid(MatrizCompo(B2), 2, 2)) = "MO" Then Mid(MatrizCompo(B2), 34, 4) = cate
+                            If AlvoEve = "P" And Trim(Mid(MatrizCompo(B2), 2, 9)) = "MOD000350" Then Mid(MatrizCompo(B2), 34, 4) = cate
                         Next
                     Next
                 End If
@@ -255,9 +255,9 @@ Partial Module Module1
                     If contq > UBound(MatrizCompo) Then ReDim Preserve MatrizCompo(contq)
                     MatrizCompo(contq) = Space(100)
                     Mid(MatrizCompo(contq), 1, 1) = TipoElemEmop(Trim(Mid(linhaw, 18, 10)))
-                    Mid(MatrizCompo(contq), 2, 15) = Mid(linhaw, 18, 10) 'SOMA
-                    Mid(MatrizCompo(contq), 17, 17) = Trim(Mid(linhaw, 28, 20)) 'CATEG
-                    Mid(MatrizCompo(contq), 34, 17) = Trim(Mid(linhaw, 48, 10)) 'SOMAV
+                    Mid(MatrizCompo(contq), 2, 15) = Mid(linhaw, 18, 10)
+                    Mid(MatrizCompo(contq), 17, 17) = Trim(Mid(linhaw, 28, 20))
+                    Mid(MatrizCompo(contq), 34, 17) = Trim(Mid(linhaw, 48, 10))
                     i = i + 1
                     If i > LOF(2) / 70 Then Exit Do
 

@@ -166,13 +166,12 @@ Partial Module Module1
         Array.Sort(SnpServIndx)
     End Sub
     Public Sub CarregaCatalogosEmop()
-        Dim t, t2, Qr, arq, arq2, Ordem As String, casref, K2, porinsumo, kk As Long
+        Dim t, t2, ArqReu, arq, arq2, ArqXemop As String, casref, K2, NumRegReu, kk As Long
         arq = Diretorio + "\emopser.dcx"
         arq2 = Diretorio + "\emopele.dcx"
-        Qr = Diretorio + "\emopreu.dcx"
-        If Dir(arq, FileAttribute.Normal) = "" Or Dir(arq2, FileAttribute.Normal) = "" Or Dir(Qr, FileAttribute.Normal) = "" Then
-            t = "Arquivos do sistema EMOP incompletos ou ausentes. Impossivel prosseguir"
-            MsgBox(t)
+        ArqReu = Diretorio + "\emopreu.dcx"
+        If Dir(arq, FileAttribute.Normal) = "" Or Dir(arq2, FileAttribute.Normal) = "" Or Dir(ArqReu, FileAttribute.Normal) = "" Then
+            MsgBox("Arquivos do sistema EMOP incompletos ou ausentes. Impossivel prosseguir")
             TrocaSistema("F")
             Exit Sub
         End If
@@ -189,11 +188,11 @@ Partial Module Module1
         FileClose(1)
         ' Incluir serviços do usuario ao catalogo 
         Dim nomaxi As Integer
-        Ordem = Diretorio + "\Xemop.dcx"
-        If Dir(Ordem, FileAttribute.Normal) <> "" Then
+        ArqXemop = Diretorio + "\Xemop.dcx"
+        If Dir(ArqXemop, FileAttribute.Normal) <> "" Then
             nomaxi = casref
             FileClose(1)
-            FileOpen(1, Ordem, OpenMode.Random, , , 300)
+            FileOpen(1, ArqXemop, OpenMode.Random, , , 300)
             ' The array is grown to hold every user record first, then trimmed to the ones
             ' actually kept.
             casref = (LOF(1) / 300) + UBound(EmopSER)
@@ -250,12 +249,12 @@ Partial Module Module1
             Next
             FileClose(1)
             FileClose(1)
-            FileOpen(1, Qr, OpenMode.Random, , , 130)
-            porinsumo = LOF(1) / 130
+            FileOpen(1, ArqReu, OpenMode.Random, , , 130)
+            NumRegReu = LOF(1) / 130
             ' Records from emopreu.dcx are appended after the element records, and kk counts from
             ' 1 within that file.
-            ReDim Preserve EmopEle(casref + porinsumo)
-            For K2 = casref + 1 To casref + porinsumo
+            ReDim Preserve EmopEle(casref + NumRegReu)
+            For K2 = casref + 1 To casref + NumRegReu
                 kk = kk + 1
                 FileGet(1, t, kk, True)
                 EmopEle(K2) = Space(120)
@@ -278,7 +277,6 @@ Partial Module Module1
         t = Space(42)
         For K2 = 1 To casref
             FileGet(1, t, K2, True)
-            EmopCom(K2) = Space(42)
             EmopCom(K2) = t
         Next
         FileClose(1)
