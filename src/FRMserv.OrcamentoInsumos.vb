@@ -11,7 +11,7 @@ Partial Public Class FRMserv
         Dim j As Integer
 
         'Matriz com os insumos de todos os itens do orçamento
-        Dim MatrizPreco(10) As String
+        Dim MatrizInsumos(10) As String
 
         Call recompoeMatrizPlan()
 
@@ -114,14 +114,14 @@ Partial Public Class FRMserv
             If Not EhCodEmop(codigo1) And EhCodSCO(codigo1) = False Then
                 'item sem composição
                 nItens += 1
-                If nItens > UBound(MatrizPreco) Then ReDim Preserve MatrizPreco(nItens)
+                If nItens > UBound(MatrizInsumos) Then ReDim Preserve MatrizInsumos(nItens)
                 ' Record layout is 100 fixed columns: column 1 is a flag, 2 to 16 the code, 17 to
                 ' 33 the quantity, and an "N" in column 51 marks an item with no composition.
                 msg = Space(100)
                 Mid$(msg, 51, 1) = "N"
                 Mid$(msg, 2, 15) = codigo1
                 Mid$(msg, 17, 17) = qtd
-                MatrizPreco(nItens) = msg
+                MatrizInsumos(nItens) = msg
             Else
                 For j = 1 To UBound(MatrizCompo)
                     ' Records starting with "V" are skipped, and the all-Z sentinel ends this
@@ -129,7 +129,7 @@ Partial Public Class FRMserv
                     If Mid(MatrizCompo(j), 1, 1) <> "V" Then
                         If MatrizCompo(j) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit For
                         nItens += 1
-                        If nItens > UBound(MatrizPreco) Then ReDim Preserve MatrizPreco(nItens)
+                        If nItens > UBound(MatrizInsumos) Then ReDim Preserve MatrizInsumos(nItens)
                         msg = Mid(MatrizCompo(j), 1, 16)
                         ' Input quantity is coefficient × (1 + percent/100) × budget quantity; for
                         ' example 2 × (1 + 0.01 × 10) × 5 = 11.
@@ -139,7 +139,7 @@ Partial Public Class FRMserv
                             If Len(msg) >= 100 Then Exit Do
                             msg = msg & " "
                         Loop
-                        MatrizPreco(nItens) = msg
+                        MatrizInsumos(nItens) = msg
                     End If
                 Next j
             End If
@@ -147,12 +147,12 @@ Partial Public Class FRMserv
         Loop
 
         'vamos agora ordenar esta matriz ascendentemente
-        For nItens = 1 To UBound(MatrizPreco)
+        For nItens = 1 To UBound(MatrizInsumos)
             ' Blank slots become the all-Z sentinel so the sort pushes them to the end. Slot 0 is
             ' never filled, and since Nothing sorts first, the data stays from slot 1 on.
-            If Trim(MatrizPreco(nItens)) = "" Then MatrizPreco(nItens) = "ZZZZZZZZZZZZZZZZZZZZ"
+            If Trim(MatrizInsumos(nItens)) = "" Then MatrizInsumos(nItens) = "ZZZZZZZZZZZZZZZZZZZZ"
         Next nItens
-        System.Array.Sort(MatrizPreco)
+        System.Array.Sort(MatrizInsumos)
 
         '--------------------------------------------------------------
         'vamos somar os itens repetidos contidos na matriz ordenada.
@@ -162,42 +162,42 @@ Partial Public Class FRMserv
         qtd = "0"
         Do
             nItens = nItens + 1
-            If nItens > UBound(MatrizPreco) Then Exit Do
-            If MatrizPreco(nItens) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit Do
+            If nItens > UBound(MatrizInsumos) Then Exit Do
+            If MatrizInsumos(nItens) = "ZZZZZZZZZZZZZZZZZZZZ" Then Exit Do
 
-            codigo1 = Mid(MatrizPreco(nItens), 2, 15)
+            codigo1 = Mid(MatrizInsumos(nItens), 2, 15)
             ' The running total of the current code is kept. For codes A 2 and A 3, the second
             ' record gets 5 and the first is flagged "*".
-            qtd = Trim(Str(XVal(Mid(MatrizPreco(nItens), 17, 17)) + XVal(qtd)))
+            qtd = Trim(Str(XVal(Mid(MatrizInsumos(nItens), 17, 17)) + XVal(qtd)))
             If codigo1 = codigoAnterior Then
-                Mid$(MatrizPreco(nItens), 17, 17) = Space(17)
-                Mid$(MatrizPreco(nItens), 17, 17) = qtd
+                Mid$(MatrizInsumos(nItens), 17, 17) = Space(17)
+                Mid$(MatrizInsumos(nItens), 17, 17) = qtd
                 ' Only the last record of each run of equal codes keeps the summed quantity;
                 ' earlier ones are flagged.
-                Mid$(MatrizPreco(nItens - 1), 1, 1) = "*"
+                Mid$(MatrizInsumos(nItens - 1), 1, 1) = "*"
             Else
                 codigoAnterior = codigo1
                 ' A new code starts the total again from its own quantity.
-                qtd = XVal(Mid(MatrizPreco(nItens), 17, 17))
+                qtd = XVal(Mid(MatrizInsumos(nItens), 17, 17))
             End If
         Loop
 
-        For nItens = 1 To UBound(MatrizPreco)
+        For nItens = 1 To UBound(MatrizInsumos)
             ' Flagged duplicates become sentinels, so a second sort moves them out of the data.
-            If Mid(MatrizPreco(nItens), 1, 1) = "*" Then MatrizPreco(nItens) = "ZZZZZZZZZZZZZZZZZZZZ"
+            If Mid(MatrizInsumos(nItens), 1, 1) = "*" Then MatrizInsumos(nItens) = "ZZZZZZZZZZZZZZZZZZZZ"
         Next nItens
 
         'vamos ordenar novamente para retirar os itens repetidos
 
-        System.Array.Sort(MatrizPreco)
+        System.Array.Sort(MatrizInsumos)
 
         'vamos passar os itens somados para a matriz Compo
         For j = 1 To UBound(MatrizCompo)
-            ' Summed records are copied until the first sentinel or the end of MatrizPreco. A
+            ' Summed records are copied until the first sentinel or the end of MatrizInsumos. A
             ' sentinel is then written, because readers of MatrizCompo stop at it.
-            If j <= UBound(MatrizPreco) Then
-                If MatrizPreco(j) <> "ZZZZZZZZZZZZZZZZZZZZ" Then
-                    MatrizCompo(j) = MatrizPreco(j)
+            If j <= UBound(MatrizInsumos) Then
+                If MatrizInsumos(j) <> "ZZZZZZZZZZZZZZZZZZZZ" Then
+                    MatrizCompo(j) = MatrizInsumos(j)
                     Continue For
                 End If
             End If
@@ -254,16 +254,16 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub Button63_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button63.Click
-        Dim codigo1 As String
-        Dim codigo2 As String
-        Dim descri As String
-        Dim rt As String
-        Dim qtd As String
+        Dim NumItem As String
+        Dim CodItem As String
+        Dim Descricao As String
+        Dim Unid As String
+        Dim PrecoUnit As String
         Dim i As Integer
         Dim j As Integer
-        Dim time1 As String
+        Dim Quant As String
 
-        Dim lin As String
+        Dim Linha As String
 
         'Fundamental......só se pode excluir um item 
         'se o item estiver selecionado.
@@ -294,18 +294,18 @@ Partial Public Class FRMserv
 
         Do
 
-            codigo1 = Trim(DataGridView4.Rows(j).Cells(0).Value)
-            codigo2 = Trim(DataGridView4.Rows(j).Cells(1).Value)
-            descri = Trim(DataGridView4.Rows(j).Cells(2).Value)
+            NumItem = Trim(DataGridView4.Rows(j).Cells(0).Value)
+            CodItem = Trim(DataGridView4.Rows(j).Cells(1).Value)
+            Descricao = Trim(DataGridView4.Rows(j).Cells(2).Value)
 
-            rt = Trim(DataGridView4.Rows(j).Cells(3).Value)
-            qtd = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(4).Value))
-            time1 = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(5).Value))
+            Unid = Trim(DataGridView4.Rows(j).Cells(3).Value)
+            PrecoUnit = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(4).Value))
+            Quant = TrocaVirgula(Trim(DataGridView4.Rows(j).Cells(5).Value))
 
             'traps necessárias
-            If (codigo1 + codigo2 + descri + rt + time1) = "" And j > 1 Then Exit Do
+            If (NumItem + CodItem + Descricao + Unid + Quant) = "" And j > 1 Then Exit Do
 
-            If (codigo1 + codigo2 + descri + rt + time1) <> "" Then
+            If (NumItem + CodItem + Descricao + Unid + Quant) <> "" Then
                 i = i + 1
                 ' The selected row is skipped and i is undone, so the rows below it move up one
                 ' slot.
@@ -317,17 +317,17 @@ Partial Public Class FRMserv
                         ReDim Preserve MatrizPlan(i)
                     End If
                     ' Record layout: item number in 2 to 16, code in 17 to 31, description in 32
-                    ' to 931, rt in 932 to 941, quantity in 942 to 956, time1 in 957 to 971.
-                    lin = Space(990)
-                    Mid$(lin, 2, 15) = codigo1
-                    Mid$(lin, 17, 15) = codigo2
-                    Mid$(lin, 32, 900) = descri
-                    Mid$(lin, 932, 10) = rt
-                    Mid$(lin, 942, 15) = qtd
-                    Mid$(lin, 957, 15) = time1
+                    ' to 931, unit in 932 to 941, unit price in 942 to 956, quantity in 957 to 971.
+                    Linha = Space(990)
+                    Mid$(Linha, 2, 15) = NumItem
+                    Mid$(Linha, 17, 15) = CodItem
+                    Mid$(Linha, 32, 900) = Descricao
+                    Mid$(Linha, 932, 10) = Unid
+                    Mid$(Linha, 942, 15) = PrecoUnit
+                    Mid$(Linha, 957, 15) = Quant
 
 
-                    MatrizPlan(i) = lin
+                    MatrizPlan(i) = Linha
                     Debug.Print(MatrizPlan(i))
                     Debug.Print(i)
                 End If

@@ -8,9 +8,9 @@ Partial Public Class FRMserv
     ''' </summary>
     Private Sub Button68_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button68.Click
         recompoeMatrizPlan()
-        Dim I, j As Long
+        Dim I As Long
         Dim TempCod As String
-        Dim txtaux As String = MatrizPlan(1)
+        Dim Cabecalho As String = MatrizPlan(1)
         ' The header is blanked so its text does not decide where it lands. After the sort, index
         ' 1 is overwritten with the saved header, so this relies on the blank line ending up at
         ' index 1.
@@ -26,7 +26,7 @@ Partial Public Class FRMserv
         ' marker, so the code decides the order only among lines with the same first character.
         Array.Sort(MatrizPlan)
 
-        MatrizPlan(1) = txtaux
+        MatrizPlan(1) = Cabecalho
         ' comeca a ordenar de volta de acordo com a nova coluna
         For I = 2 To UBound(MatrizPlan)
             TempCod = Mid(MatrizPlan(I), 2, 15)
@@ -38,13 +38,13 @@ Partial Public Class FRMserv
     End Sub
     ''' <summary>
     ''' Rebuilds MatrizPlan from the grid. Index 1 is the header and items start at index 2. Item
-    ''' fields are: code 2-16, cell 1 at 17-31, COEF 32-931, UNIDADE 932-941, INDEX1 942-956, TOT1
-    ''' 957-971.
+    ''' fields are: item number 2-16, code 17-31, description 32-931, unit 932-941, unit price
+    ''' 942-956, quantity 957-971.
     ''' </summary>
     Private Sub recompoeMatrizPlan()
 
         ' recebe os dados do gridplan em caso de alteracoes diretas, ou de copiar/colar
-        Dim CodPlan, DescPlan, COEF, UNIDADE, INDEX1, TOT1, TOT2, ll As String
+        Dim NumItem, CodItem, Descricao, Unid, PrecoUnit, Quant, Linha As String
         Dim v, n, I As Integer
         For I = 1 To UBound(MatrizPlan)
             MatrizPlan(I) = Space(990)
@@ -53,28 +53,28 @@ Partial Public Class FRMserv
         v = 1
         Do
 
-            CodPlan = Trim(DataGridView4.Rows(n).Cells(0).Value)
-            DescPlan = Trim(DataGridView4.Rows(n).Cells(1).Value)
-            COEF = Trim(DataGridView4.Rows(n).Cells(2).Value)
-            UNIDADE = Trim(DataGridView4.Rows(n).Cells(3).Value)
-            INDEX1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(4).Value))
-            TOT1 = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(5).Value))
+            NumItem = Trim(DataGridView4.Rows(n).Cells(0).Value)
+            CodItem = Trim(DataGridView4.Rows(n).Cells(1).Value)
+            Descricao = Trim(DataGridView4.Rows(n).Cells(2).Value)
+            Unid = Trim(DataGridView4.Rows(n).Cells(3).Value)
+            PrecoUnit = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(4).Value))
+            Quant = TrocaVirgula(Trim(DataGridView4.Rows(n).Cells(5).Value))
             ' A fully blank row stops reading only from the third grid row on. Blank rows 0 and 1
-            ' are skipped. INDEX1 is not part of the blank test. The last grid row ends it too.
-            If CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" And n > 1 Then Exit Do
-            If Not CodPlan & DescPlan & COEF & UNIDADE & TOT1 = "" Then
+            ' are skipped. PrecoUnit is not part of the blank test. The last grid row ends it too.
+            If NumItem & CodItem & Descricao & Unid & Quant = "" And n > 1 Then Exit Do
+            If Not NumItem & CodItem & Descricao & Unid & Quant = "" Then
                 v = v + 1
                 If v > UBound(MatrizPlan) Then ReDim Preserve MatrizPlan(v)
-                ll = Space(990)
+                Linha = Space(990)
                 ' A Mid assignment never lengthens the string, so longer cell text is cut at the
                 ' field width. For example, a 20-character code keeps its first 15.
-                Mid(ll, 2, 15) = CodPlan
-                Mid(ll, 17, 15) = DescPlan
-                Mid(ll, 32, 900) = COEF
-                Mid(ll, 932, 10) = UNIDADE
-                Mid(ll, 942, 15) = INDEX1
-                Mid(ll, 957, 15) = TOT1
-                MatrizPlan(v) = ll
+                Mid(Linha, 2, 15) = NumItem
+                Mid(Linha, 17, 15) = CodItem
+                Mid(Linha, 32, 900) = Descricao
+                Mid(Linha, 932, 10) = Unid
+                Mid(Linha, 942, 15) = PrecoUnit
+                Mid(Linha, 957, 15) = Quant
+                MatrizPlan(v) = Linha
             End If
             n = n + 1
 
@@ -98,7 +98,7 @@ Partial Public Class FRMserv
     ''' For example, " 12,5 " becomes "12.5". A blank cell gives "".
     ''' </summary>
     Public Function TrocaVirgula(ByVal a) As String
-        Dim I, F As Integer
+        Dim I As Integer
         a = Trim(a)
         For I = 1 To Len(a)
             If Mid(a, I, 1) = "," Then Mid(a, I, 1) = "." ' virgula vira ponto; obrigatorio p/ funcao Val
@@ -107,17 +107,17 @@ Partial Public Class FRMserv
     End Function
 
     ''' <summary>
-    ''' Replaces INDEX1 of catalogued items with prices from the chosen month. Other items are left
-    ''' unchanged.
+    ''' Replaces the unit price of catalogued items with prices from the chosen month. Other items
+    ''' are left unchanged.
     ''' </summary>
     Private Sub Button67_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button67.Click
         recompoeMatrizPlan()
-        Dim I, Msg, Tmp As String
+        Dim NovoMes, Tmp As String
         Dim MesS, MesE, MesF As String
         Dim I1, n As Integer
         Dim TemEmop, TemSco, TemSinapi As Boolean
         Dim SistFace As String
-        Dim Str As String
+        Dim Preco As String
         ' guarda os dados para nao perder nada
         SistFace = Sistema
         MesE = MesbaseE
@@ -148,13 +148,13 @@ Partial Public Class FRMserv
         Tmp = Tmp & "Obrelix recomenda gravar seu orçamento antes desta modificação. Ela é IRREVERSÍVEL"
 
         If MsgBox(Tmp, MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
-        I = InputBox("Escolha o mês para a nova base de preços ( padrão mmaa )", "muda mês", "mmaa")
-        If I = "" Then Exit Sub
+        NovoMes = InputBox("Escolha o mês para a nova base de preços ( padrão mmaa )", "muda mês", "mmaa")
+        If NovoMes = "" Then Exit Sub
         ' Only the length is checked; the text is not checked as a month.
-        If Not Len(I) = 4 Then MsgBox("mes base digitado fora do padrão") : Exit Sub
-        TextBox17.Text = I
+        If Not Len(NovoMes) = 4 Then MsgBox("mes base digitado fora do padrão") : Exit Sub
+        TextBox17.Text = NovoMes
         ' Stores the new month in the header's last four columns.
-        Mid(MatrizPlan(1), 987, 4) = I
+        Mid(MatrizPlan(1), 987, 4) = NovoMes
         ProgressBar1.Visible = True
         ProgressBar1.Value = 30
         ' The passes run Emop, then SCO, then Sinapi. A code that matches more than one test is
@@ -162,24 +162,24 @@ Partial Public Class FRMserv
         For I1 = 2 To UBound(MatrizPlan)
             If EhCodEmop(Trim(Mid(MatrizPlan(I1), 17, 15))) Then
                 ' Emop
-                MesbaseE = I
+                MesbaseE = NovoMes
                 Tmp = Trim(Mid(MatrizPlan(I1), 17, 15))
                 ' A 13a code is looked up in the 13a service file of the month typed, opened here;
                 ' when that month's file is not in the folder, the code is not found.
                 If Len(Tmp) = 12 Then
-                    Str = AchaPrixServ(Tmp)
-                ElseIf Dir(Diretorio & "\emop13" & I & ".dcx") <> "" Then
+                    Preco = AchaPrixServ(Tmp)
+                ElseIf Dir(Diretorio & "\emop13" & NovoMes & ".dcx") <> "" Then
                     AbreArquivosEmop13a()
-                    Str = AchaPrixServ(Tmp)
-                Else : Str = "n/enc"
+                    Preco = AchaPrixServ(Tmp)
+                Else : Preco = "n/enc"
                 End If
                 ' A code that is not found keeps its old price and gets "*" at column 972, the
-                ' first column past TOT1.
-                If Not Str = "n/enc" Then
+                ' first column past the quantity.
+                If Not Preco = "n/enc" Then
                     ' The field is blanked first so a shorter price leaves no digits of the old
                     ' one.
                     Mid(MatrizPlan(I1), 942, 15) = Space(15)
-                    Mid(MatrizPlan(I1), 942, 15) = Str
+                    Mid(MatrizPlan(I1), 942, 15) = Preco
                 Else : Mid(MatrizPlan(I1), 972, 1) = "*"
                 End If
             End If
@@ -188,12 +188,12 @@ Partial Public Class FRMserv
         For I1 = 2 To UBound(MatrizPlan)
             If EhCodSCO(Trim(Mid(MatrizPlan(I1), 17, 15))) = True Then
                 ' sco
-                MesbaseF = I
+                MesbaseF = NovoMes
                 CarregaSCO()
-                Str = AchaPrixServ(ReduzCodSCO(Trim(Mid(MatrizPlan(I1), 17, 15))))
-                If Not Str = "n/enc" Then
+                Preco = AchaPrixServ(ReduzCodSCO(Trim(Mid(MatrizPlan(I1), 17, 15))))
+                If Not Preco = "n/enc" Then
                     Mid(MatrizPlan(I1), 942, 15) = Space(15)
-                    Mid(MatrizPlan(I1), 942, 15) = Str
+                    Mid(MatrizPlan(I1), 942, 15) = Preco
                 Else : Mid(MatrizPlan(I1), 972, 1) = "*"
                 End If
             End If
@@ -201,20 +201,20 @@ Partial Public Class FRMserv
         ProgressBar1.Value = 90
         For I1 = 2 To UBound(MatrizPlan)
             If EhCodSINAPI(Trim(Mid(MatrizPlan(I1), 17, 15))) = True Then
-                MesbaseS = I
+                MesbaseS = NovoMes
                 CarregaSinapi()
                 ' sinapi
-                Str = ""
+                Preco = ""
                 ' An empty Sinapi table marks every Sinapi item as not found.
-                If UBound(SnpServ) = 0 Then Str = "n/enc"
+                If UBound(SnpServ) = 0 Then Preco = "n/enc"
 
-                If Not Str = "n/enc" Then
+                If Not Preco = "n/enc" Then
                     n = AchaRS(Trim(Mid(MatrizPlan(I1), 17, 15)))
-                    If n > 0 Then Str = Mid(SnpServ(n), 327, 15) Else Str = "n/enc"
+                    If n > 0 Then Preco = Mid(SnpServ(n), 327, 15) Else Preco = "n/enc"
                 End If
-                If Not Str = "n/enc" Then
+                If Not Preco = "n/enc" Then
                     Mid(MatrizPlan(I1), 942, 15) = Space(15)
-                    Mid(MatrizPlan(I1), 942, 15) = Str
+                    Mid(MatrizPlan(I1), 942, 15) = Preco
                 Else : Mid(MatrizPlan(I1), 972, 1) = "*"
                 End If
 
@@ -256,19 +256,19 @@ Partial Public Class FRMserv
     Private Sub ListBox6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox6.Click
         'coloca titulo no orçamento
         recompoeMatrizPlan()
-        Dim Str As String
-        Dim Str2 As String
+        Dim msg As String
+        Dim Tipo As String
         Dim matrizaux(UBound(MatrizPlan) + 1) As Object
         If ListBox6.Text = "ABANDONA : não inclui nada" Then ListBox6.Visible = False : ListBox6.Items.Clear() : Exit Sub
-        Str = "Escolha :" & Ch
-        Str = Str & "<T> TÌTULO" & Ch
-        Str = Str & "<t> sub-título"
-        Str2 = InputBox(Str, "inclui titulo", "T")
-        If Str2 = "" Then ListBox6.Visible = False : ListBox6.Items.Clear() : Exit Sub
+        msg = "Escolha :" & Ch
+        msg = msg & "<T> TÌTULO" & Ch
+        msg = msg & "<t> sub-título"
+        Tipo = InputBox(msg, "inclui titulo", "T")
+        If Tipo = "" Then ListBox6.Visible = False : ListBox6.Items.Clear() : Exit Sub
 
         matrizaux(1) = MatrizPlan(1)
         matrizaux(2) = Space(990)
-        ' The title text goes in the COEF field.
+        ' The title text goes in the description field.
         Mid(matrizaux(2), 32, 900) = ListBox6.Text
 
         For Nplan = 2 To UBound(MatrizPlan)
@@ -281,8 +281,8 @@ Partial Public Class FRMserv
         Next
         ' Only the first character of the answer is stored in column 1. "t" also lowercases the
         ' text for a sub-title. Any other answer's first character is stored as typed.
-        Mid(MatrizPlan(2), 1, 1) = Str2
-        If Str2 = "t" Then Mid(MatrizPlan(2), 32, 900) = LCase(Mid(MatrizPlan(2), 32, 900))
+        Mid(MatrizPlan(2), 1, 1) = Tipo
+        If Tipo = "t" Then Mid(MatrizPlan(2), 32, 900) = LCase(Mid(MatrizPlan(2), 32, 900))
 
 
         ListBox6.Items.Clear() : ListBox6.Visible = False
