@@ -25,21 +25,19 @@ Partial Public Class FRMserv
         ListBox1.Visible = False
 
 
-        Dim retorno As Object
         ' Tries the Windows folder first, then system32, and does nothing if neither calculator
         ' exists.
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then Exit Sub
-            retorno = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus)
+            Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus)
             Exit Sub
         End If
-        retorno = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus)
+        Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus)
 
 
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim aa As Object
         ListBox1.Visible = False
         Dim n = DateString
         ' DateString is "MM-dd-yyyy", so this rearranges it into a daily notes file name in
@@ -47,8 +45,7 @@ Partial Public Class FRMserv
         Dim ArqMemo = Mid(n, 4, 2) & Mid(n, 1, 2) & Mid(n, 7, 4) & ".txt"
         ' Opens today's notes file in the Diretorio folder; Notepad offers to create it when it
         ' does not exist.
-        Dim A = "C:\windows\NOTEPAD.EXE " & Diretorio & ArqMemo
-        aa = Shell(A, AppWinStyle.NormalFocus)
+        Shell("C:\windows\NOTEPAD.EXE " & Diretorio & ArqMemo, AppWinStyle.NormalFocus)
 
 
     End Sub

@@ -292,7 +292,7 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim a, comando, b As String
+        Dim a, comando As String
         a = DateString()
         ' DateString is "MM-dd-yyyy". Rearranging it gives a "ddMMyyyy.txt" name, so there is one
         ' notes file per day.
@@ -300,7 +300,7 @@ Partial Public Class FRMserv
         a = a & ".txt"
         ' Diretorio is concatenated directly, so it must end with a path separator.
         comando = "C:\windows\NOTEPAD.EXE " & Diretorio & a
-        b = Shell(comando, AppWinStyle.NormalFocus)
+        Shell(comando, AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -308,9 +308,9 @@ Partial Public Class FRMserv
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then
                 Exit Sub
-            Else : Dim i = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus)
+            Else : Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus)
             End If
-        Else : Dim i = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus)
+        Else : Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus)
         End If
     End Sub
 

@@ -189,30 +189,28 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub Button46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim res0 As Object
         ' Tries the Windows folder first, then system32. If neither has the calculator, nothing
         ' happens.
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then
                 Exit Sub
             End If
-            res0 = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
+            Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
         Else
-            res0 = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
+            Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
         End If
     End Sub
 
     Private Sub Button45_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim arc As String
         Dim prc As String
-        Dim res0 As String
         arc = DateString()
         ' DateString gives MM-dd-yyyy, which is rearranged here into the log name ddMMyyyy.
         arc = Mid(arc, 4, 2) & Mid(arc, 1, 2) & Mid(arc, 7, 4)
         arc = arc & ".txt"
         ' Diretorio is joined directly to the file name, so it must end with a path separator.
         prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        res0 = Shell(prc, AppWinStyle.NormalFocus, False)
+        Shell(prc, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -265,12 +263,11 @@ Partial Public Class FRMserv
     Private Sub Button32_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim arc As String
         Dim prc As String
-        Dim res0 As String
         arc = DateString()
         arc = Mid(arc, 4, 2) & Mid(arc, 1, 2) & Mid(arc, 7, 4)
         arc = arc & ".txt"
         prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        res0 = Shell(prc, AppWinStyle.NormalFocus, False)
+        Shell(prc, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -22,13 +22,13 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
-        Dim kCol As Integer, cod As String, cod1 As String, kres As Integer, codRe As String, kEle As Integer
-        Dim tipoele As String, i As Integer, numero As String, codAtu As String, icomp As Integer, Tipo As String
-        Dim tComp As Boolean, t13a As Boolean
+        Dim kCol As Integer, cod As String, codRe As String, kEle As Integer
+        Dim tipoele As String, i As Integer, codAtu As String
+        Dim TemEmop As Boolean, TemSco As Boolean
         ' Only the first column holds the code this procedure acts on, so clicks in any other
         ' column are ignored.
         kCol = DataGridView3.CurrentCell.ColumnIndex : If kCol > 0 Then Exit Sub
-        cod1 = DataGridView3.CurrentCell.Value : codAtu = DataGridView3.CurrentRow.Cells.Item(6).Value
+        cod = DataGridView3.CurrentCell.Value : codAtu = DataGridView3.CurrentRow.Cells.Item(6).Value
         ' In an "INSUMOS " view, the scan starts at row 1. A 5-character numeric code marks one
         ' catalog and a 9-character code the other. Once both kinds have been seen, the reduction
         ' is refused before anything changes.
@@ -37,10 +37,10 @@ Partial Public Class FRMserv
                 codAtu = DataGridView3.Rows(i).Cells.Item(0).Value
                 codAtu = Microsoft.VisualBasic.Trim(codAtu)
                 If codAtu <> "" Then
-                    If Len(codAtu) = 5 And XVal(codAtu) > 0 Then tComp = True
-                    If Len(codAtu) = 9 Then t13a = True
+                    If Len(codAtu) = 5 And XVal(codAtu) > 0 Then TemEmop = True
+                    If Len(codAtu) = 9 Then TemSco = True
                 End If
-                If tComp And t13a Then
+                If TemEmop And TemSco Then
                     codAtu = "Este procedimento (reduzir reutilizadas) não está disponível em orçamentos"
                     codAtu = codAtu & " mixtos com itens EMOP e itens SCO"
                     MsgBox(codAtu)
@@ -48,24 +48,24 @@ Partial Public Class FRMserv
                 End If
             Next
         End If
-        If cod1 <> "" Then
+        If cod <> "" Then
             ' A code counts as re-usable when TipoElemEmop returns "R" for a 5-character code, or
             ' when the code itself starts with "R".
-            If Len(cod1) = 5 Then tipoele = TipoElemEmop(cod1)
-            If Microsoft.VisualBasic.Left(cod1, 1) = "R" Then tipoele = "R"
+            If Len(cod) = 5 Then tipoele = TipoElemEmop(cod)
+            If Microsoft.VisualBasic.Left(cod, 1) = "R" Then tipoele = "R"
         End If
-        If cod1 = "" Or tipoele <> "R" Then
+        If cod = "" Or tipoele <> "R" Then
             codAtu = "Utilize este procedimento para selecionar o código de um elementar re-utilizado e "
             codAtu = codAtu & "reduzi-lo a itens de materiais, m.de obra e equipamentos" & Ch
-            codAtu = codAtu & "Codigo selecionado (" & cod1 & ") não é um re-utilizado"
+            codAtu = codAtu & "Codigo selecionado (" & cod & ") não é um re-utilizado"
             MsgBox(codAtu)
         Else
-            If Len(cod1) = 5 Then
+            If Len(cod) = 5 Then
                 ' Uppercase "E" and lowercase "e" are different modes. "E" looks up the in-memory
                 ' EMOP table, while "e" uses the 13a lookup. With any other mode kEle stays 0 and
                 ' the next line exits.
-                If Sistema = "E" Then kEle = AchaElemEmop(cod1)
-                If Sistema = "e" Then kEle = AchaElemEmop13a(cod1)
+                If Sistema = "E" Then kEle = AchaElemEmop(cod)
+                If Sistema = "e" Then kEle = AchaElemEmop13a(cod)
                 If kEle <= 0 Then Exit Sub
                 ' The re-usable's code sits at characters 52–63 of the fixed-width EmopEle record.
                 If Sistema = "E" Then codRe = Microsoft.VisualBasic.Mid(EmopEle(kEle), 52, 12)
@@ -77,28 +77,27 @@ Partial Public Class FRMserv
                     ' In that record the code is at characters 12–24, trimmed of padding.
                     codRe = Trim(Microsoft.VisualBasic.Mid(codAtu, 12, 13))
                 End If
-                Call ReduzCompo(cod1, codRe)
+                Call ReduzCompo(cod, codRe)
             Else
                 If tipoele = "R" Then
-                    kEle = AchaElemSCO(cod1)
+                    kEle = AchaElemSCO(cod)
                     If kEle <= 0 Then Exit Sub
                     ' In the SCO record the code is at characters 121–130.
                     codRe = Microsoft.VisualBasic.Mid(RioEle(kEle), 121, 10)
-                    Call ReduzCompo(cod1, codRe)
+                    Call ReduzCompo(cod, codRe)
                 End If
             End If
         End If
     End Sub
 
     Private Sub Button39_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim k
         ' The Windows folder is tried first, then system32. If neither has the calculator, the
         ' button does nothing.
         If Dir("C:\WINDOWS\CALC.EXE") = "" Then
             If Dir("C:\windows\system32\calc.exe") = "" Then Exit Sub
-            k = Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
+            Shell("C:\windows\system32\calc.exe", AppWinStyle.NormalFocus, False)
         Else
-            k = Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
+            Shell("C:\WINDOWS\CALC.EXE", AppWinStyle.NormalFocus, False)
         End If
     End Sub
 
