@@ -9,7 +9,7 @@ Partial Public Class FRMserv
     ''' </summary>
     Private Sub Button21_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button21.Click
         ListBox1.Visible = False
-        Dim resp, y, msg As String
+        Dim resp, msg As String
         Dim m, mr As Long
         If Sistema = "E" Or Sistema = "e" Then
             ' Keeps the row shown before the search so that a failed search can redraw the same

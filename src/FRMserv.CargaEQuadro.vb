@@ -14,7 +14,7 @@ Partial Public Class FRMserv
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ArquivoSNP As String
-        Dim strr As String
+        Dim LinhaSessao As String
         Dim j As Single
         Dim tmp As String
 
@@ -30,8 +30,6 @@ Partial Public Class FRMserv
         ' True. Otherwise the text stays "12.34" (length 5).
         tmp = Trim(Str(tmp))
         If Len(tmp) = 4 Then ConfigVirgula = True
-
-        strr = ""
 
         Demo = True
 
@@ -57,15 +55,15 @@ Partial Public Class FRMserv
         If Dir(Diretorio & "\lastsession.dcx") <> "" Then
             FileClose(1)
             FileOpen(1, Diretorio & "\lastsession.dcx", OpenMode.Input)
-            strr = LineInput(1)
-            Sistema = Mid(strr, 1, 1)
-            If Mid(strr, 2, 4) <> "0000" Then MesbaseE = Mid(strr, 2, 4)
-            If Mid(strr, 6, 4) <> "0000" Then MesbaseF = Mid(strr, 6, 4)
-            If Mid(strr, 10, 4) <> "0000" Then MesbaseS = Mid(strr, 10, 4)
-            Sistema = Mid(strr, 1, 1)
-            RE = XVal(Mid(strr, 14, 5))
-            RF = XVal(Mid(strr, 19, 5))
-            RS = XVal(Mid(strr, 24, 5))
+            LinhaSessao = LineInput(1)
+            Sistema = Mid(LinhaSessao, 1, 1)
+            If Mid(LinhaSessao, 2, 4) <> "0000" Then MesbaseE = Mid(LinhaSessao, 2, 4)
+            If Mid(LinhaSessao, 6, 4) <> "0000" Then MesbaseF = Mid(LinhaSessao, 6, 4)
+            If Mid(LinhaSessao, 10, 4) <> "0000" Then MesbaseS = Mid(LinhaSessao, 10, 4)
+            Sistema = Mid(LinhaSessao, 1, 1)
+            RE = XVal(Mid(LinhaSessao, 14, 5))
+            RF = XVal(Mid(LinhaSessao, 19, 5))
+            RS = XVal(Mid(LinhaSessao, 24, 5))
 
         Else
 
@@ -81,13 +79,13 @@ Partial Public Class FRMserv
 
         ' confere datas primeiro que os arquivos certamente não existem 
         ' poder aber um sem ler o outro 
-        Dim tmp1 As String
+        Dim ArquivoSCO As String
         tmp = Diretorio & "\emop*" & MesbaseE & ".dcx"
-        tmp1 = Diretorio & "\rioser" & MesbaseF & ".dcx"
+        ArquivoSCO = Diretorio & "\rioser" & MesbaseF & ".dcx"
         ArquivoSNP = Diretorio & "\snpserv" & MesbaseS & ".dcx"
         ' If any one of the three month files is missing, the months are corrected before any file
         ' is opened. The emop pattern uses a wildcard, so any name with that month matches.
-        If Dir(tmp, FileAttribute.Normal) = "" Or Dir(tmp1, FileAttribute.Normal) = "" Or Dir(ArquivoSNP, FileAttribute.Normal) = "" Then CorrigeMesBaseErrado()
+        If Dir(tmp, FileAttribute.Normal) = "" Or Dir(ArquivoSCO, FileAttribute.Normal) = "" Or Dir(ArquivoSNP, FileAttribute.Normal) = "" Then CorrigeMesBaseErrado()
 
         ' Blank or zero session positions are raised to 1, the scroll bar minimum.
         If RE = 0 Then RE = 1
@@ -507,7 +505,7 @@ Partial Public Class FRMserv
 
         Dim i As Integer
 
-        Dim tmp As String
+        Dim MesSel As String
 
         For i = 1 To UBound(MatrizSel)
             If Trim(Mid(MatrizSel(i), 1, 15)) = TextBox1.Text Then
@@ -529,10 +527,10 @@ Partial Public Class FRMserv
         ' columns 16-20, the form Button7_Click restores into MesbaseE, MesbaseF or MesbaseS.
         MatrizSel(RSel) = Space(20)
         Mid(MatrizSel(RSel), 1, 15) = TextBox1.Text
-        tmp = Trim(TextBox2.Text)
+        MesSel = Trim(TextBox2.Text)
         ' The two characters starting seven from the end and the last two characters are joined.
-        tmp = Mid(tmp, Len(tmp) - 6, 2) & Mid(tmp, Len(tmp) - 1, 2)
-        Mid(MatrizSel(RSel), 16, 5) = tmp
+        MesSel = Mid(MesSel, Len(MesSel) - 6, 2) & Mid(MesSel, Len(MesSel) - 1, 2)
+        Mid(MatrizSel(RSel), 16, 5) = MesSel
 
         Button7.Visible = True
         Button8.Visible = True
