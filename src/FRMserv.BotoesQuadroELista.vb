@@ -244,7 +244,7 @@ Partial Public Class FRMserv
         If Sistema = "F" Then
             n = Mid(ListBox2.Text, 1, 2)
             ' Pads the two-character group prefix with zeros to build the group's header code,
-            ' e.g. "03" becomes "0300000000".
+            ' e.g. "AL" becomes "AL00000000".
             n = n & "00000000"
             Rcod = AchaRF(n)
             ' The lookup result is negated and advanced by one to reach the row shown for the
@@ -424,7 +424,6 @@ Partial Public Class FRMserv
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
-        Dim ff As Integer
         ' The third tab's input grid is refilled each time it is opened.
         If TabControl1.SelectedIndex = 2 Then EncheGridInsumos()
 
@@ -473,18 +472,15 @@ Partial Public Class FRMserv
         ' system's row.
         If TabControl1.SelectedIndex = 1 Then
             If Sistema = "E" Then
-                ff = CInt(RE - 1)
                 VScrollBar1.Maximum = UBound(EmopSER)
                 VScrollBar1.Value = RE
 
             End If
             If Sistema = "F" Then
-                ff = CInt(RF - 1)
                 VScrollBar1.Maximum = UBound(RioSer)
                 VScrollBar1.Value = RF
             End If
             If Sistema = "S" Then
-                ff = CInt(RS - 1)
                 VScrollBar1.Maximum = UBound(SnpServ)
                 VScrollBar1.Value = RS
             End If
@@ -529,10 +525,6 @@ Partial Public Class FRMserv
             EncheGridServ()
         End If
 
-        Dim ff As Integer
-        ff = VScrollBar1.Value
-        ff = ff - 1
-        If ff <= 0 Then ff = 1
 
 
         ' The services grid returns to its first row after every move.
