@@ -3,8 +3,8 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Partial Public Class FRMserv
 
     ''' <summary>
-    ''' Excel application and its first worksheet, set only while Button48_Click exports and cleared
-    ''' right after.
+    ''' Excel application and its first worksheet, set only while an export to Excel runs
+    ''' (PlanNoExcel, Button52_Click) and cleared right after.
     ''' </summary>
     Dim xl As Excel.Application
     Dim xlw As Object
@@ -76,17 +76,12 @@ Partial Public Class FRMserv
     Private Sub Button47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim i As Integer
         Dim k As Integer
-        Dim n As Integer
         Dim prc As String
         Dim prc2 As String
         Dim a As Boolean
         Dim b As Boolean
         Dim msg As String
-        Dim reg256 As String
-        Dim total As Integer
-        Dim total2 As Integer
-        Dim total3 As Integer
-        Dim total4 As Integer
+        Dim Registro As String
         msg = "Entre com a 1a. palavra"
         prc = UCase(InputBox(msg, "palavras-chave", " "))
         prc = TiraAcentos(prc)
@@ -127,10 +122,10 @@ Partial Public Class FRMserv
                 If i > LOF(3) / 310 Then Exit Do
                 ' The buffer is preset to 310 characters so FileGet fills one whole fixed-length
                 ' record.
-                reg256 = Space(310)
-                FileGet(3, reg256, i, True)
+                Registro = Space(310)
+                FileGet(3, Registro, i, True)
                 ' The description is characters 25 to 274 of the record.
-                msg = TiraAcentos(Trim(Mid(reg256, 25, 250)))
+                msg = TiraAcentos(Trim(Mid(Registro, 25, 250)))
                 a = False
                 b = False
                 For k = 1 To Len(msg)
@@ -203,14 +198,14 @@ Partial Public Class FRMserv
 
     Private Sub Button45_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim arc As String
-        Dim prc As String
+        Dim comando As String
         arc = DateString()
         ' DateString gives MM-dd-yyyy, which is rearranged here into the log name ddMMyyyy.
         arc = Mid(arc, 4, 2) & Mid(arc, 1, 2) & Mid(arc, 7, 4)
         arc = arc & ".txt"
         ' Diretorio is joined directly to the file name, so it must end with a path separator.
-        prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        Shell(prc, AppWinStyle.NormalFocus, False)
+        comando = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
+        Shell(comando, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -262,12 +257,12 @@ Partial Public Class FRMserv
     ''' </summary>
     Private Sub Button32_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim arc As String
-        Dim prc As String
+        Dim comando As String
         arc = DateString()
         arc = Mid(arc, 4, 2) & Mid(arc, 1, 2) & Mid(arc, 7, 4)
         arc = arc & ".txt"
-        prc = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
-        Shell(prc, AppWinStyle.NormalFocus, False)
+        comando = "C:\windows\NOTEPAD.EXE " & Diretorio & arc
+        Shell(comando, AppWinStyle.NormalFocus, False)
     End Sub
 
     Private Sub Button48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
