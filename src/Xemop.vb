@@ -45,49 +45,48 @@ Public Class Xemop
     End Sub
     Sub Grava()
         Dim Ma As String
-        Dim m, Sd, Su, I, D As String
-        Dim L, ua As Integer
-        Dim Vu(1) As String
-        m = Trim(TextBox1.Text)
-        Sd = Trim(TextBox2.Text)
-        Su = Trim(TextBox3.Text)
-        I = Trim(TextBox4.Text)
-        D = Trim(TextBox5.Text)
+        Dim cod, descricao, unid, preco, DataItem As String
+        Dim L As Integer
+        cod = Trim(TextBox1.Text)
+        descricao = Trim(TextBox2.Text)
+        unid = Trim(TextBox3.Text)
+        preco = Trim(TextBox4.Text)
+        DataItem = Trim(TextBox5.Text)
 
-        If m = "" Or Sd = "" Or Su = "" Or I = "" Or D = "" Then
+        If cod = "" Or descricao = "" Or unid = "" Or preco = "" Or DataItem = "" Then
             MsgBox("dados incompletos")
             Exit Sub
         End If
 
-        If PadraoEmop(m) = False Then
+        If PadraoEmop(cod) = False Then
             MsgBox("Código fora do padrão Emop.Use nn.nnn.nnn-n sendo ultimo digito maior que 4")
             ItemNovo()
             Exit Sub
         End If
         ' Character 12 is the final digit of nn.nnn.nnn-n, and it must be 5 to 9.
-        If XVal(Mid(m, 12, 1)) < 5 Then
+        If XVal(Mid(cod, 12, 1)) < 5 Then
             MsgBox("Último algarismo do código deve ser maior que 4")
             ItemNovo()
             Exit Sub
         End If
 
-        If Len(Sd) > 200 Then
+        If Len(descricao) > 200 Then
             Ma = "Descrição não pode exceder 200 carateres." & _
-            "Sua descrição tem " & Len(Sd) & " caracteres"
+            "Sua descrição tem " & Len(descricao) & " caracteres"
             MsgBox(Ma)
             ItemNovo()
             Exit Sub
         End If
 
-        For L = 1 To Len(I)
-            If Mid(I, L, 1) = "," Then
+        For L = 1 To Len(preco)
+            If Mid(preco, L, 1) = "," Then
                 MsgBox("preço: Use PONTO no lugar da VIRGULA")
                 ItemNovo()
                 Exit Sub
             End If
         Next L
         ' The date must be exactly dd/mm/aa, 8 characters with slashes at positions 3 and 6.
-        If Len(D) <> 8 Or Mid(D, 3, 1) <> "/" Or Mid(D, 6, 1) <> "/" Then
+        If Len(DataItem) <> 8 Or Mid(DataItem, 3, 1) <> "/" Or Mid(DataItem, 6, 1) <> "/" Then
             MsgBox("Data fora do padrão. Use dd/mm/aa")
             ItemNovo()
             Exit Sub
@@ -97,13 +96,12 @@ Public Class Xemop
         FileOpen(1, ArqX, OpenMode.Random, , , 300)
 
         Ma = Space(300)
-        Ma = Space(300)
         ' Values longer than their field are cut to the field width by Mid assignment.
-        Mid(Ma, 2, 12) = m
-        Mid(Ma, 14, 200) = Sd
-        Mid(Ma, 214, 10) = Su
-        Mid(Ma, 224, 15) = I
-        Mid(Ma, 239, 8) = D
+        Mid(Ma, 2, 12) = cod
+        Mid(Ma, 14, 200) = descricao
+        Mid(Ma, 214, 10) = unid
+        Mid(Ma, 224, 15) = preco
+        Mid(Ma, 239, 8) = DataItem
 
         FilePut(1, Ma, RX, True)
         FileClose(1)
@@ -172,7 +170,6 @@ Public Class Xemop
             Else
                 FileClose(1)
                 FileOpen(1, ArqX, OpenMode.Random, , , 300)
-                FileGet(1, Sx, RX, True)
                 FileGet(1, Sx, RX, True)
                 ' Only the flag is set, so the record stays in place and later record numbers do
                 ' not shift.

@@ -1,13 +1,13 @@
 Public Class splash
 
-    Dim i As Integer
+    Dim Progresso As Integer
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         ' Forty ticks of 2 reach 80, so the bar never fills.
-        i = i + 2
-        ProgressBar1.Value = i
-        If i >= 80 Then
+        Progresso = Progresso + 2
+        ProgressBar1.Value = Progresso
+        If Progresso >= 80 Then
             ' Stopped first so FRMserv is shown once.
             Timer1.Enabled = False
             FRMserv.Show()
