@@ -60,7 +60,6 @@ Partial Public Class FRMserv
             If Mid(LinhaSessao, 2, 4) <> "0000" Then MesbaseE = Mid(LinhaSessao, 2, 4)
             If Mid(LinhaSessao, 6, 4) <> "0000" Then MesbaseF = Mid(LinhaSessao, 6, 4)
             If Mid(LinhaSessao, 10, 4) <> "0000" Then MesbaseS = Mid(LinhaSessao, 10, 4)
-            Sistema = Mid(LinhaSessao, 1, 1)
             RE = XVal(Mid(LinhaSessao, 14, 5))
             RF = XVal(Mid(LinhaSessao, 19, 5))
             RS = XVal(Mid(LinhaSessao, 24, 5))

@@ -45,8 +45,6 @@ Partial Public Class FRMserv
         Next Nplan
 
         If (sinapiOk = 1) And (Emop13aOk + EmopOk + scoOk) = 0 Then
-            msg = ""
-
             msg = "Função não disponível para o sistema SINAPI"
             MsgBox(msg, MsgBoxStyle.Information, "INSUMOS DO ORÇAMENTO")
 
@@ -56,8 +54,6 @@ Partial Public Class FRMserv
         ' More than one flag set means the budget mixes systems, so the inputs cannot be priced
         ' from one base.
         If (Emop13aOk + EmopOk + scoOk + sinapiOk) > 1 Then
-            msg = ""
-
             msg = "Seu orçamento apresenta itens de sistemas diferentes. ("
             If Emop13aOk = 1 Then msg += " *EMOP13a edição* "
             If EmopOk = 1 Then msg += "  *EMOP* "
@@ -100,7 +96,6 @@ Partial Public Class FRMserv
         '----------------------------------------------------------------------------------------
         'Vamos então percorrer o grid do orçamento e montar uma matriz com os insumos de
         'cada item composto e com os itens sem composição
-        msg = ""
         ' The grid is read from row 0 and stops at the first row whose code, quantity and
         ' description are all blank.
         Do

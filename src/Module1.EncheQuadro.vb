@@ -22,7 +22,8 @@ Partial Module Module1
         ' description spans positions 15 to 264.
         FRMserv.TextBox4.Text = Mid(VettInter, 15, 1) & LCase(Trim(Mid(VettInter, 16, 249)))
         ValorSer = XVal(Trim(Mid(VettInter, 276, 15)))
-        ' Rows whose code ends in "999-0" show the price without the "R$ " prefix.
+        ' Characters 8-12 are compared with "999-0", the end of a 12a index code (see
+        ' EncheQuadroEmop); a 13a code never has it there, so every 13a row shows "R$ ".
         If Mid(VettInter, 8, 5) <> "999-0" Then
             FRMserv.TextBox6.Text = "R$ " & Format(ValorSer, "###0.00")
             ' MesbaseE is read as "MMYY" and shown as "MM/20YY".
